@@ -45,7 +45,7 @@ namespace IxbeRix.TypeImages
 			this.ImagesList.Images.SetKeyName(3, "assemblies");
 			this.ImagesList.Images.SetKeyName(4, "abstract");
 			this.ImagesList.Images.SetKeyName(5, "field");
-			this.ImagesList.Images.SetKeyName(6, "implementinterfaces");
+			this.ImagesList.Images.SetKeyName(6, "implementedinterfaces");
 			this.ImagesList.Images.SetKeyName(7, "property");
 			this.ImagesList.Images.SetKeyName(8, "methodstatic");
 			this.ImagesList.Images.SetKeyName(9, "fieldprivate");
