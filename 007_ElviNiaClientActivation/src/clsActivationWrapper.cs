@@ -57,6 +57,88 @@ namespace ElviNia.ClientActivation
         [System.Diagnostics.DebuggerStepThrough()]
         private void InitializeComponent()
         {
+            this.components = new System.ComponentModel.Container();
+            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(ErrorForm));
+            this.ToolTip1 = new System.Windows.Forms.ToolTip(this.components);
+            this.imlErrorIcons = new System.Windows.Forms.ImageList(this.components);
+            this.picIcon = new System.Windows.Forms.PictureBox();
+            this.Label1 = new System.Windows.Forms.Label();
+            this.lblError = new System.Windows.Forms.Label();
+            this.cmdDetails = new System.Windows.Forms.Button();
+            this.btnRetry = new System.Windows.Forms.Button();
+            this.cmdOK = new System.Windows.Forms.Button();
+            this.txtDetails = new System.Windows.Forms.TextBox();
+            this.SuspendLayout();
+            // 
+            // imlErrorIcons: 0 Critical, 1 Exclamation
+            // 
+            this.imlErrorIcons.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("imlErrorIcons.ImageStream")));
+            this.imlErrorIcons.TransparentColor = System.Drawing.Color.Transparent;
+            // 
+            // picIcon
+            // 
+            this.picIcon.Location = new System.Drawing.Point(12, 12);
+            this.picIcon.Size = new System.Drawing.Size(32, 32);
+            this.picIcon.SizeMode = System.Windows.Forms.PictureBoxSizeMode.CenterImage;
+            // 
+            // Label1
+            // 
+            this.Label1.AutoSize = true;
+            this.Label1.Location = new System.Drawing.Point(56, 16);
+            // 
+            // lblError
+            // 
+            this.lblError.Location = new System.Drawing.Point(56, 12);
+            this.lblError.Size = new System.Drawing.Size(340, 70);
+            // 
+            // cmdDetails
+            // 
+            this.cmdDetails.Location = new System.Drawing.Point(12, 92);
+            this.cmdDetails.Size = new System.Drawing.Size(90, 23);
+            this.cmdDetails.Text = "&More Info";
+            this.cmdDetails.Click += new System.EventHandler(this.cmdDetails_Click);
+            // 
+            // btnRetry
+            // 
+            this.btnRetry.Location = new System.Drawing.Point(240, 92);
+            this.btnRetry.Size = new System.Drawing.Size(75, 23);
+            this.btnRetry.Text = "&Retry";
+            this.btnRetry.Click += new System.EventHandler(this.btnRetry_Click);
+            // 
+            // cmdOK
+            // 
+            this.cmdOK.Location = new System.Drawing.Point(321, 92);
+            this.cmdOK.Size = new System.Drawing.Size(75, 23);
+            this.cmdOK.Text = "OK";
+            this.cmdOK.Click += new System.EventHandler(this.cmdOK_Click);
+            // 
+            // txtDetails
+            // 
+            this.txtDetails.Location = new System.Drawing.Point(12, 124);
+            this.txtDetails.Multiline = true;
+            this.txtDetails.ReadOnly = true;
+            this.txtDetails.ScrollBars = System.Windows.Forms.ScrollBars.Vertical;
+            this.txtDetails.Size = new System.Drawing.Size(384, 30);
+            this.txtDetails.Visible = false;
+            // 
+            // ErrorForm
+            // 
+            this.AcceptButton = this.cmdOK;
+            this.ClientSize = new System.Drawing.Size(408, 126);
+            this.Controls.Add(this.picIcon);
+            this.Controls.Add(this.Label1);
+            this.Controls.Add(this.lblError);
+            this.Controls.Add(this.cmdDetails);
+            this.Controls.Add(this.btnRetry);
+            this.Controls.Add(this.cmdOK);
+            this.Controls.Add(this.txtDetails);
+            this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
+            this.MaximizeBox = false;
+            this.MinimizeBox = false;
+            this.ShowInTaskbar = false;
+            this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
+            this.ResumeLayout(false);
+            this.PerformLayout();
         }
 
         #region Event Handlers
@@ -142,6 +224,7 @@ namespace ElviNia.ClientActivation
     {
         UndefinedError = -1,
         OK = 0,
+        Activated = OK,
         InvalidRegistration = 1,
         DeactivatedRegistration = 2,
         InvalidUniqueKey = 3,
@@ -185,7 +268,23 @@ namespace ActivationSupport
 
         internal static string GetStatusMessage(ActivationStatus status, string details)
         {
-            return null;
+            string message;
+            switch (status)
+            {
+                case ActivationStatus.Activated:
+                    message = "The product is activated.";
+                    break;
+                case ActivationStatus.LicenseFileNotFound:
+                    message = "No licence was found for this product.";
+                    break;
+                case ActivationStatus.InvalidActivationKey:
+                    message = "The licence server refused the registration key.";
+                    break;
+                default:
+                    message = "The licence could not be confirmed (" + status + ").";
+                    break;
+            }
+            return string.IsNullOrEmpty(details) ? message : message + " " + details;
         }
 
         internal static string GetMessageText(MessageTypes messageType)
@@ -195,6 +294,7 @@ namespace ActivationSupport
 
         internal static void ShowStatus(IWin32Window owner, ActivationStatus status)
         {
+            ShowErrorMessage(owner, GetStatusMessage(status, null));
         }
 
         internal static void ShowMessage(IWin32Window owner, string message)
@@ -207,7 +307,13 @@ namespace ActivationSupport
 
         internal static void ShowErrorMessage(IWin32Window owner, string message)
         {
+            using (ErrorForm errorForm = new ErrorForm())
+                errorForm.ShowError(message, string.Empty, Microsoft.VisualBasic.MsgBoxStyle.Exclamation);
         }
+    }
+
+    internal class LicenseRecord
+    {
     }
 
     internal class RegistrationClient

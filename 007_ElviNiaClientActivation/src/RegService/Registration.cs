@@ -1,3 +1,5 @@
+// Stand-in for the licence server: there is no licence server here, so this proxy answers every
+// call as a server that refuses (false, null or 0) and never confirms a key.
 using System;
 using System.Data;
 

@@ -1,0 +1,56 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace ClassMaster.Tests
+{
+    /// <summary>
+    /// Drives the modal dialogs an action opens, as a user would: each new modal form is handed, in
+    /// the order it appears, to the next handler; a form with no handler left is closed.
+    /// </summary>
+    public static class Dialogs
+    {
+        public static List<Form> Drive(Action action, params Action<Form>[] handlers)
+        {
+            HashSet<Form> seen = new HashSet<Form>(Application.OpenForms.Cast<Form>());
+            List<Form> shown = new List<Form>();
+            List<Timer> timers = new List<Timer>();
+            Action watch = null;
+            watch = () =>
+            {
+                // Mono does not re-enter a busy timer, so a handler that opens a nested dialog
+                // leaves the watching to a fresh timer.
+                Timer timer = new Timer { Interval = 50 };
+                timers.Add(timer);
+                timer.Tick += (s, e) =>
+                {
+                    Form f = Application.OpenForms.Cast<Form>().FirstOrDefault(o => !seen.Contains(o) && o.Visible && o.Modal);
+                    if (f == null) return;
+                    seen.Add(f);
+                    shown.Add(f);
+                    timer.Stop();
+                    watch();
+                    if (shown.Count <= handlers.Length) handlers[shown.Count - 1](f);
+                    else f.Close();
+                };
+                timer.Start();
+            };
+            watch();
+            try { action(); }
+            finally { timers.ForEach(t => { t.Stop(); t.Dispose(); }); }
+            return shown;
+        }
+
+        public static T Find<T>(Control parent, string name) where T : Control
+        {
+            return (T)parent.Controls.Find(name, true).Single();
+        }
+
+        /// <summary>All the text a dialog shows, for checking its message.</summary>
+        public static string Text(Control c)
+        {
+            return c.Text + " " + string.Join(" ", c.Controls.Cast<Control>().Select(Text));
+        }
+    }
+}
