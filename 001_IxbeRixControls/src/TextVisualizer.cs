@@ -26,7 +26,23 @@ namespace IxbeRix.Controls
 		bool		_visible         = false;
 
 		#endregion
+
+		internal TextVisualizer()
+		{
+		}
+
+		protected TextVisualizer(string imageResource, string typeKey)
+		{
+			_imageResource = imageResource;
+			_typeKey = typeKey;
+		}
+
 		#region METHODS
+
+		protected virtual string ConvertToText(object objectToDisplay)
+		{
+			return ObjectConverter.ConvertToEditableXml(objectToDisplay);
+		}
 
 		void Render()
 		{
@@ -35,7 +51,7 @@ namespace IxbeRix.Controls
 				// A null object shows as empty text; any conversion error is swallowed and leaves
 				// the previous text in place.
 				_tb.Text = _objectToDisplay != null ? 
-					ObjectConverter.ConvertToEditableXml(_objectToDisplay) :
+					ConvertToText(_objectToDisplay) :
 					String.Empty;
 				_tb.Refresh();
 				_tb.BringToFront();

@@ -47,6 +47,14 @@ namespace Sample.Math
     }
 
     internal class Internals { }
+
+    public struct Pair
+    {
+        public int Left;
+        private int _right;
+        public Pair(int left, int right) { Left = left; _right = right; }
+        public int Right { get { return _right; } }
+    }
 }
 
 namespace Sample.Text
