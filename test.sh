@@ -10,8 +10,9 @@ results=$(mktemp -d)
 export HOME="$results/home" MONO_IOMAP=all
 mkdir -p "$HOME"
 status=0
-for dll in tests/*Tests/bin/Debug/*Tests.dll; do
-  name=$(basename "$dll" .dll)
+for dir in tests/*Tests; do
+  name=$(basename "$dir")
+  dll="$dir/bin/Debug/$name.dll"
   timeout 900 xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "$results/$name.xml" || status=1
 done
 python3 - "$results" <<'PY'

@@ -37,7 +37,7 @@ namespace ClassMaster.Runtime
             Assembly typeInfoService = null;
             // Load or CreateInstance failures here throw out of the static constructor and leave
             // the type unusable for the rest of the process.
-            typeInfoService = Assembly.Load("RalvoBex, Version=1.0.0., Culture=neutral");
+            typeInfoService = Assembly.Load("RalvoBex, Version=1.0.0.0, Culture=neutral");
             // CreateInstance returns null when the type is not found, and Add then stores null, so
             // GetService hands back null for that key.
             object classLoaderObject = typeInfoService.CreateInstance("IxbeRix.TypeServices.TypeInfoService");

@@ -23,12 +23,14 @@ Partial Class ClipBoardForm
     'Do not modify it using the code editor.
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents btnOk As System.Windows.Forms.Button
+    Friend WithEvents btnTest As System.Windows.Forms.Button
     Friend WithEvents splitContainer As System.Windows.Forms.SplitContainer
     Friend WithEvents pgObjView As ObjectDisplay
     Friend WithEvents dgObjects As System.Windows.Forms.DataGridView
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.btnCancel = New System.Windows.Forms.Button
         Me.btnOk = New System.Windows.Forms.Button
+        Me.btnTest = New System.Windows.Forms.Button
         Me.splitContainer = New System.Windows.Forms.SplitContainer
         Me.dgObjects = New System.Windows.Forms.DataGridView
         Me.pgObjView = New IxbeRix.Controls.ObjectDisplay
@@ -58,6 +60,16 @@ Partial Class ClipBoardForm
         Me.btnOk.TabIndex = 1
         Me.btnOk.Text = "Ok"
         '
+        'btnTest
+        '
+        Me.btnTest.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnTest.DialogResult = System.Windows.Forms.DialogResult.Yes
+        Me.btnTest.Location = New System.Drawing.Point(644, 126)
+        Me.btnTest.Name = "btnTest"
+        Me.btnTest.Size = New System.Drawing.Size(75, 23)
+        Me.btnTest.TabIndex = 1
+        Me.btnTest.Text = "Test"
+        '
         'splitContainer
         '
         Me.splitContainer.Dock = System.Windows.Forms.DockStyle.Fill
@@ -74,6 +86,7 @@ Partial Class ClipBoardForm
         '
         Me.splitContainer.Panel2.Controls.Add(Me.pgObjView)
         Me.splitContainer.Panel2.Controls.Add(Me.btnOk)
+        Me.splitContainer.Panel2.Controls.Add(Me.btnTest)
         Me.splitContainer.Panel2.Controls.Add(Me.btnCancel)
         Me.splitContainer.Size = New System.Drawing.Size(731, 479)
         Me.splitContainer.SplitterDistance = 246

@@ -65,6 +65,8 @@ Public Class ClipBoardForm
     Private Sub ObjClipBoard_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         btnOk.Visible = True
         btnCancel.Visible = True
+        ' Test picks the selected object, which only the managed viewer returns.
+        btnTest.Visible = _manage
         ' The table arrives with every row Unchanged. The value column is dropped so the grid
         ' shows only the key and the type.
         Dim dt As System.Data.DataTable = GetTableFromClipBoardHash()
@@ -133,7 +135,7 @@ Public Class ClipBoardForm
 #End Region
 
 #Region " Methods "
-    Private Sub btnTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTest.Click
 
         Me.Close()
     End Sub
