@@ -452,9 +452,15 @@ namespace IxbeRix.TypeEditors
 		{
 			using (ItemCreatorForm frm = new ItemCreatorForm())
 			{
+				frm.Collection = _viewObject;
 				if (frm.ShowDialog() == DialogResult.OK)
 				{
-
+					System.Collections.IList list = _viewObject as System.Collections.IList;
+					if (list != null)
+					{
+						list.Add(frm.EditedValue);
+						objectDisplayCollection.SetObject(_viewObject, "ListVisualizer", _readOnly, _viewObjectType);
+					}
 				}
 			}
 		}

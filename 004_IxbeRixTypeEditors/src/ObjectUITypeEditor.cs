@@ -46,7 +46,19 @@ namespace IxbeRix.TypeEditors
 			bool readOnly = context.PropertyDescriptor.IsReadOnly;
 
 			ObjectEditorForm frm = new ObjectEditorForm(value, context.PropertyDescriptor.PropertyType, readOnly);
+			ShowEditor(frm, context);
+			// The dialog result is not checked; the form's EditedValue is taken either way.
+			value = frm.EditedValue;
 
+			return base.EditValue (context, provider, value);
+		}
+
+		/// <summary>
+		/// Places the editor on the cascade of open editors, titles it after the property and
+		/// shows it.
+		/// </summary>
+		protected void ShowEditor(Form frm, ITypeDescriptorContext context)
+		{
 			// Find position of last editor if possible.
 			Point lastLocation = _editorService.GetLastEditorLocation();
 			// Point.Empty is read as "no earlier editor"; then the dialog centers on its parent.
@@ -61,10 +73,6 @@ namespace IxbeRix.TypeEditors
 			// Property "Items" of type List`1 gives the title "Items (List`1)".
 			frm.Text = context.PropertyDescriptor.Name + " (" + context.PropertyDescriptor.PropertyType.Name + ")";
 			frm.ShowDialog();
-			// The dialog result is not checked; the form's EditedValue is taken either way.
-			value = frm.EditedValue;
-
-			return base.EditValue (context, provider, value);
 		}
 		#endregion
 		

@@ -16,6 +16,7 @@ namespace ClassMaster.Tests
             HashSet<Form> seen = new HashSet<Form>(Application.OpenForms.Cast<Form>());
             List<Form> shown = new List<Form>();
             List<Timer> timers = new List<Timer>();
+            Exception failure = null;
             Action watch = null;
             watch = () =>
             {
@@ -31,14 +32,25 @@ namespace ClassMaster.Tests
                     shown.Add(f);
                     timer.Stop();
                     watch();
-                    if (shown.Count <= handlers.Length) handlers[shown.Count - 1](f);
-                    else f.Close();
+                    try
+                    {
+                        if (failure != null || shown.Count > handlers.Length) f.Close();
+                        else handlers[shown.Count - 1](f);
+                    }
+                    catch (Exception ex)
+                    {
+                        // A failing check closes the dialogs so the action returns to report it.
+                        failure = failure ?? ex;
+                        shown.ForEach(o => o.Close());
+                    }
                 };
                 timer.Start();
             };
             watch();
             try { action(); }
             finally { timers.ForEach(t => { t.Stop(); t.Dispose(); }); }
+            if (failure != null)
+                throw new Exception("A dialog's handler failed", failure);
             return shown;
         }
 

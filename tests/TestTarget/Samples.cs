@@ -48,6 +48,13 @@ namespace Sample.Math
 
     internal class Internals { }
 
+    public class Holder
+    {
+        public Calculator Calc { get; set; }
+        public List<Calculator> Items { get; set; }
+        public string Note { get; set; }
+    }
+
     public struct Pair
     {
         public int Left;

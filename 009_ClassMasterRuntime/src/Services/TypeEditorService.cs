@@ -16,14 +16,16 @@ namespace ClassMaster.Runtime.Services
         #region ITypeEditorService Members
 
         /// <summary>
-        /// Closes newest first, marking each as cancelled so a modal caller sees Cancel.
+        /// Closes newest first, marking each as cancelled so a modal caller sees Cancel. The stack
+        /// is emptied first: under Mono a closing editor's RemoveOpenEditor runs inside Close and
+        /// would otherwise pop the next editor before it is closed.
         /// </summary>
         public void CloseAllOpenEditors()
         {
-            Form editor = null;
-            while (OpenEditors.Count > 0)
+            Form[] editors = OpenEditors.ToArray();
+            OpenEditors.Clear();
+            foreach (Form editor in editors)
             {
-                editor = OpenEditors.Pop();
                 editor.DialogResult = DialogResult.Cancel;
                 editor.Close();
             }
