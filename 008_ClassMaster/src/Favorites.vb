@@ -7,6 +7,7 @@ Public Class Favorites
     Private _selectedFav As String = String.Empty
     Private _sortOrder As SortOrder
     Private _sortColumn As Integer = 0
+    Private _appSettings As UserAppSettings = tester._appSettings
 
 
     Public Property Items As SortedList

@@ -166,10 +166,9 @@ Public Class TesterOptions
     Private Sub StartStatus(ByVal status As String)
 
         With Me.status
-            ' Items are looked up by key, and ToolStripItemCollection matches keys without regard
-            ' to case.
+            ' Items are looked up by key, spelled as the item names: Mono matches keys with case.
             .Items("statuslabel").Text = status
-            .Items("statusimage").Visible = True
+            .Items("statusImage").Visible = True
         End With
 
         ' Refresh repaints now instead of waiting for the next paint message.
@@ -181,7 +180,7 @@ Public Class TesterOptions
 
         With Me.status
             .Items("statuslabel").Text = String.Empty
-            .Items("statusimage").Visible = False
+            .Items("statusImage").Visible = False
         End With
 
     End Sub

@@ -115,7 +115,7 @@ Public Class XPathQuery
 
     Private Sub butXmlView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butXmlView.Click
         Try
-            Using viewer As New XmlDocumentViewer(_doc)
+            Using viewer As New ParmViewer(_doc)
                 viewer.ShowDialog()
                 If Not IsNothing(viewer.EditedParm) Then
                     ' The viewer may return a document or raw text, and text is parsed again.

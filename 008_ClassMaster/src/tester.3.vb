@@ -82,7 +82,7 @@ Partial Public Class tester
     Public Sub LoadAssemblies()
         Dim userSettings As New UserAppSettings
 
-        Dim nsub As Integer = 1
+        Dim nsub As Integer = 0
 
         Dim rt As New Runtime.ClassMasterRuntime
         Dim tis As ITypeInfoService = CType(rt.GetService(GetType(ITypeInfoService)), ITypeInfoService)
@@ -390,8 +390,8 @@ Partial Public Class tester
                     ' For any other node, the status, previous test objects, results and
                     ' constructor list are cleared, a fresh profiler is created, and Execute is
                     ' disabled.
-                    statusStrip.Items.Item("ssobject").Text = String.Empty
-                    statusStrip.Items.Item("sstime").Visible = False
+                    statusStrip.Items.Item("ssObject").Text = String.Empty
+                    statusStrip.Items.Item("ssTime").Visible = False
                     CleanUpLastTestObjects()
                     displayResults_DeleteClick(Nothing, Nothing)
                     _tp = New TestProfiler
@@ -448,12 +448,12 @@ Partial Public Class tester
     Private Sub DisplayTime(ByVal time As String)
         statusStrip.Items("ssBusy").Visible = False
         statusStrip.Items("ssTime").Visible = True
-        statusStrip.Items("sstime").Text = "Total time: " & time
+        statusStrip.Items("ssTime").Text = "Total time: " & time
     End Sub
 
     Private Sub StartDisplayBusy(ByVal msg As String)
         statusStrip.Items("ssTime").Visible = False
-        statusStrip.Items("sstime").Text = String.Empty
+        statusStrip.Items("ssTime").Text = String.Empty
         statusStrip.Items("ssBusy").Visible = True
         statusStrip.Items("ssBusy").Text = msg
     End Sub

@@ -42,7 +42,7 @@ Partial Public Class tester
         If Not IsNothing(_tp.Output) Then
             displayResults.SetObject(_tp.Output, "PropertyGridVisualizer", True)
         End If
-        statusStrip.Items("ssobject").Text = _tp.TestObject.GetType().FullName.ToString()
+        statusStrip.Items("ssObject").Text = _tp.TestObject.GetType().FullName.ToString()
     End Sub
 
     Private Sub DisplayMSDNHelp()
@@ -227,9 +227,9 @@ Partial Public Class tester
         End If
         Me.tsbExecute.Enabled = True
         If methodName.Length = 0 Then
-            statusStrip.Items("ssobject").Text = CurrentTypeName
+            statusStrip.Items("ssObject").Text = CurrentTypeName
         Else
-            statusStrip.Items("ssobject").Text = CurrentTypeName + "." + methodName
+            statusStrip.Items("ssObject").Text = CurrentTypeName + "." + methodName
         End If
     End Sub
     ''' <summary>
@@ -247,7 +247,7 @@ Partial Public Class tester
         CleanUpLastTestObjects()
         CleanUpLastOutPut()
         Me.displayResults_DeleteClick(Nothing, Nothing)
-        statusStrip.Items("ssobject").Text = String.Empty
+        statusStrip.Items("ssObject").Text = String.Empty
     End Sub
     ''' <summary>
     ''' Releases the last output unless the clipboard service still holds it; a saved clipboard
@@ -398,12 +398,12 @@ Partial Public Class tester
                 Me.displayResults.SetObject(Me._tp.Output, "XmlVisualizer", True)
             Case DisplayType.HTML
                 Me.displayResults.SetObject(Me._tp.Output, "HtmlVisualizer", True)
-            Case DisplayType.DataGrid
+            Case DisplayType.DataSet
                 Me.displayResults.SetObject(Me._tp.Output, "DataGridViewVisualizer", True)
             Case DisplayType.PropertyGrid
-                ' Note: PropertyGrid and Default return the same instance of the PropertyGridVisualizer
+                ' Note: PropertyGrid and None return the same instance of the PropertyGridVisualizer
                 Me.displayResults.SetObject(Me._tp.Output, "PropertyGridVisualizer", True)
-            Case DisplayType.Default
+            Case DisplayType.None
                 Me.displayResults.SetObject(Me._tp.Output, "PropertyGridVisualizer", True)
         End Select
     End Sub
@@ -627,7 +627,7 @@ Partial Public Class tester
             _returnOutput = _tsd.ReturnOutput
             Me.tsbExecute.Enabled = True
             Me.ClearAllDisplays()
-            Me.statusStrip.Items("ssobject").Text = _tsd.ScriptName
+            Me.statusStrip.Items("ssObject").Text = _tsd.ScriptName
             If Me._tp Is Nothing Then
                 Me._tp = New TestProfiler
             End If

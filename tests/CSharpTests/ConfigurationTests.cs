@@ -16,7 +16,7 @@ namespace ClassMaster.Tests
             get { return (IConfigurationService)_runtime.GetService(typeof(IConfigurationService)); }
         }
 
-        internal static DataTable Assemblies(params string[] paths)
+        public static DataTable Assemblies(params string[] paths)
         {
             DataTable dt = new DataTable();
             dt.Columns.Add("Assembly", typeof(string));

@@ -9,7 +9,7 @@ namespace ClassMaster.Tests
     /// <summary>The assembly tree's data as ClassMaster loads it: TestAssys from the settings' XML list.</summary>
     public class TypeServicesTests
     {
-        internal static readonly string TargetPath = Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "TestTarget.dll");
+        public static readonly string TargetPath = Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "TestTarget.dll");
         internal static string Xml(params string[] paths)
         {
             return "<elvinia><testing><assemblies>" + string.Concat(paths.Select(p => "<assembly>" + p + "</assembly>")) + "</assemblies></testing></elvinia>";

@@ -1,0 +1,38 @@
+''' <summary>
+''' The splash shown while the main window loads; ShowAbout shows it again as the About box.
+''' </summary>
+Public Class ClassSplash
+    Inherits Form
+
+    Private lblTitle As Label
+
+    Public Sub New()
+        Dim name As Reflection.AssemblyName = Reflection.Assembly.GetExecutingAssembly().GetName()
+        lblTitle = New Label
+        lblTitle.Name = "lblTitle"
+        lblTitle.Dock = DockStyle.Fill
+        lblTitle.TextAlign = ContentAlignment.MiddleCenter
+        lblTitle.Font = New Font(FontFamily.GenericSansSerif, 14, FontStyle.Bold)
+        lblTitle.Text = My.Application.Info.Title & vbCrLf & "Version " & name.Version.ToString()
+        Controls.Add(lblTitle)
+        BackColor = Color.White
+        ClientSize = New Size(360, 160)
+        FormBorderStyle = FormBorderStyle.None
+        ShowInTaskbar = False
+        StartPosition = FormStartPosition.CenterScreen
+    End Sub
+
+    ''' <summary>
+    ''' Shows the title and version in a dialog that a click or Escape closes.
+    ''' </summary>
+    Public Sub ShowAbout()
+        FormBorderStyle = FormBorderStyle.FixedDialog
+        MaximizeBox = False
+        MinimizeBox = False
+        Text = "About " & My.Application.Info.Title
+        KeyPreview = True
+        AddHandler lblTitle.Click, Sub() Close()
+        AddHandler KeyDown, Sub(s, e) If e.KeyCode = Keys.Escape Then Close()
+        ShowDialog()
+    End Sub
+End Class
