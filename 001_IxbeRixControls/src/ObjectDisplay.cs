@@ -158,7 +158,8 @@ namespace IxbeRix.Controls
 		public bool DisplayTextVisualizer { get { return IsShown("TextVisualizer"); } set { Show("TextVisualizer", value); } }
 		public bool DisplayXmlVisualizer { get { return IsShown("XmlVisualizer"); } set { Show("XmlVisualizer", value); } }
 		public bool DisplayHtmlVisualizer { get { return IsShown("HtmlVisualizer"); } set { Show("HtmlVisualizer", value); } }
-		public bool DisplayEditCombo { get { return tscEdit.Available; } set { tscEdit.Available = value; } }
+		// Mono leaves a hidden host's combo box on screen, so the control is hidden with it.
+		public bool DisplayEditCombo { get { return tscEdit.Available; } set { tscEdit.Available = value; tscEdit.Control.Visible = value; } }
 		public bool DisplayClipboard { get { return tsbClipboard.Available; } set { tsbClipboard.Available = value; } }
 		public bool DisplayGoto { get { return tsbGoto.Available; } set { tsbGoto.Available = value; } }
 		public bool DisplaySave { get { return tsbSave.Available; } set { tsbSave.Available = value; } }

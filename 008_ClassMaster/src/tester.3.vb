@@ -215,6 +215,10 @@ Partial Public Class tester
     End Sub
 
     Private Sub tester_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        ' Mono sizes the top tool strip panel to a single row, which hides the toolbar below the
+        ' menu; the panel is given the height of both.
+        tsMain.TopToolStripPanel.AutoSize = False
+        tsMain.TopToolStripPanel.Height = MenuStrip1.Height + tsMainStrip.Height
         ' The comparison ignores case because both sides are upper-cased.
         tsmiUnlockTrialVersion.Visible = Start.statusInfo.ToUpper <> "ACTIVATED"
         ToolStripSeparator5.Visible = Start.statusInfo.ToUpper <> "ACTIVATED"

@@ -32,6 +32,17 @@ Public Class TesterTests
         tester._appSettings.Save()
     End Sub
 
+    ''' <summary>Expands the tree down to a member of a type of TestTarget and selects it.</summary>
+    Friend Shared Function SelectMember(ByVal window As tester, ByVal typeName As String, ByVal member As String) As TreeNode
+        Dim target As TreeNode = window.tvAsmView.Nodes("TestTarget")
+        target.Expand()
+        Dim typeNode As TreeNode = target.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = typeName)
+        typeNode.Expand()
+        Dim node As TreeNode = If(member Is Nothing, typeNode, typeNode.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = member))
+        window.tvAsmView.SelectedNode = node
+        Return node
+    End Function
+
     Private Function RootNames() As String()
         Return _window.tvAsmView.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray()
     End Function
@@ -77,5 +88,29 @@ Public Class TesterTests
         Assert.Equal("field", keys("Total"))
         Assert.Equal("property", keys("get_Calls() System.Int32"))
         Assert.Equal("methodstatic", keys("Twice(System.Int32) System.Int32"))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingSavesFavoritesLayoutAndLastTestAndANewWindowRestoresThem()
+        tester._appSettings.SaveLastExecute = True
+        tester._appSettings.Save()
+        Runtime(Of IConfigurationService)().SaveThreadModel(True)
+        _window = OpenWindow(TypeServicesTests.TargetPath)
+        Dim reset As TreeNode = SelectMember(_window, "Sample.Math.Calculator", "Reset() System.Void")
+        _window.ctxToggleFavorite.PerformClick()
+        Dialogs.Drive(Sub() _window.tsbExecute.PerformClick())
+        _window.Size = New Size(700, 500)
+        _window.Close()
+
+        _window = OpenWindow(TypeServicesTests.TargetPath)
+        Assert.Equal(New Size(700, 500), _window.Size)
+        Assert.Equal(reset.FullPath, _window.tvAsmView.SelectedNode.FullPath)
+        Dim favorites As String() = Nothing
+        Dialogs.Drive(Sub() _window.tsbFavorites.PerformClick(),
+                      Sub(f)
+                          favorites = Dialogs.Find(Of ListView)(f, "lsvFavs").Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(0).Text & " " & i.SubItems(1).Text).ToArray()
+                          f.Close()
+                      End Sub)
+        Assert.Equal(New String() {"Reset() System.Void Calculator"}, favorites)
     End Sub
 End Class
