@@ -548,10 +548,10 @@ Partial Public Class tester
         _tsd.ReturnOutput = _returnOutput
         _tsd.Save()
     End Sub
-    Private Sub tsbMSDN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMSDN.Click
+    Private Sub tsbMSDN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMSDN.Click, tsmiSearchMSDN.Click
         DisplayMSDNHelp()
     End Sub
-    Private Sub tsbGoogle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbGoogle.Click
+    Private Sub tsbGoogle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbGoogle.Click, tsmiSearchGoogle.Click
         DisplayGoogleResults()
     End Sub
     Private Sub tsbViewClipboard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbViewClipboard.Click

@@ -48,3 +48,23 @@ namespace ClassMaster.Tests
         }
     }
 }
+
+namespace ClassMaster.Tests
+{
+    /// <summary>UpdateUtility against the update service stand-in, as UpdateCheck calls it.</summary>
+    public class UpdateUtilityTests
+    {
+        [Fact]
+        public void NewVersionIsTheNewestReleaseOnlyWhenNewerAndGetMsiReturnsItsBytes()
+        {
+            using (new UpdateServiceStandIn("1.0.0.0", "2.5.0.0", "2.10.0.0"))
+            {
+                UpdateUtility updates = new UpdateUtility();
+                Assert.Equal("2.10.0.0", updates.NewVersion("ClassMaster", "1.0.0.0"));
+                Assert.Equal(string.Empty, updates.NewVersion("ClassMaster", "2.10.0.0"));
+                Assert.Equal(string.Empty, updates.NewVersion("ClassMaster", "3.0.0.0"));
+                Assert.Equal("installer 2.5.0.0", System.Text.Encoding.ASCII.GetString(updates.GetMSI("ClassMaster", "2.5.0.0")));
+            }
+        }
+    }
+}

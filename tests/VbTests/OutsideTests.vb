@@ -1,0 +1,59 @@
+Imports ClassMaster
+Imports ClassMaster.Runtime
+
+''' <summary>The jobs that reach outside: updates and unlocking, from the main window.</summary>
+Public Class OutsideTests
+    Implements IDisposable
+
+    Private _window As tester
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If _window IsNot Nothing Then _window.Dispose()
+    End Sub
+
+    Private Shared Function CheckForUpdates() As Object
+        Using dialog As New UpdateCheck
+            dialog.ActionType = UpdateCheck.UpdateAction.CheckForUpdates
+            dialog.ShowDialog()
+            Return dialog.ActionResult
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub UpdateDialogReportsANewerReleaseOrNone()
+        Dim current As Version = GetType(tester).Assembly.GetName().Version
+        Using New UpdateServiceStandIn(current.ToString(), "9.0.0.0")
+            Assert.Equal("9.0.0.0", CheckForUpdates())
+        End Using
+        Using New UpdateServiceStandIn(current.ToString())
+            Assert.Equal(String.Empty, CheckForUpdates())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RefusedKeyLeavesTheUnlockMenu()
+        _window = TesterTests.OpenWindow(TypeServicesTests.TargetPath)
+        Assert.True(_window.tsmiUnlockTrialVersion.Available)
+        Dim message As String = Nothing
+        Dialogs.Drive(Sub() _window.tsmiUnlockTrialVersion.PerformClick(),
+                      Sub(f)
+                          Dialogs.Find(Of TextBox)(f, "txtKey").Text = "AAAA-BBBB-CCCC"
+                          Dialogs.Find(Of Button)(f, "btnOK").PerformClick()
+                      End Sub,
+                      Sub(f)
+                          message = Dialogs.Text(f)
+                          f.Close()
+                      End Sub)
+        Assert.Contains("refused", message)
+        Assert.True(_window.tsmiUnlockTrialVersion.Available)
+    End Sub
+
+    ''' <summary>Mono cannot hand a URL to the desktop: the searches end in Process.Start's Win32Exception.</summary>
+    <Fact>
+    Public Sub ToolsMenuSearchesReachTheBrowserHandOff()
+        _window = TesterTests.OpenWindow(TypeServicesTests.TargetPath)
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Reset() System.Void")
+        Assert.Throws(Of ComponentModel.Win32Exception)(Sub() _window.tsmiSearchGoogle.PerformClick())
+        Assert.Throws(Of ComponentModel.Win32Exception)(Sub() _window.tsmiSearchMSDN.PerformClick())
+    End Sub
+End Class
