@@ -509,8 +509,6 @@ Partial Public Class tester
         Dim nodeType As String = NodeSearcher.GetNodeTypeName(tvAsmView.SelectedNode)
 
         Dim RootType As TestType = LookupTestType(nodeAssembly, nodeType)
-        ' Keys are compared case-insensitively by the ToolStripItemCollection string indexer, so
-        ' "ssTime" and "sstime" find the same item.
         _tsd.TestType = RootType.GetTestType
 
         Dim tm As TestMethod

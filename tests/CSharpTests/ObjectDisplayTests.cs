@@ -32,7 +32,7 @@ namespace ClassMaster.Tests
 
         public void Dispose() { _form.Dispose(); }
 
-        internal static IEnumerable<Control> All(Control c)
+        public static IEnumerable<Control> All(Control c)
         {
             return c.Controls.Cast<Control>().SelectMany(x => new[] { x }.Concat(All(x)));
         }

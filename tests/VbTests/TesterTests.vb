@@ -20,6 +20,8 @@ Public Class TesterTests
         Runtime(Of IConfigurationService)().SaveAssemblies(ConfigurationTests.Assemblies(paths))
         Runtime(Of ITypeInfoService)().RefreshAssemblies()
         Start.statusInfo = "Not activated"
+        ' Shared by design: the program opens one main window a run, the tests several.
+        tester.CurrentTypeName = Nothing
         Dim window As New tester(New ClassSplash)
         window.Show()
         Application.DoEvents()

@@ -1,0 +1,174 @@
+Imports System.Reflection
+Imports ClassMaster
+Imports ClassMaster.Runtime
+Imports ClassMaster.Services
+Imports IxbeRix.TypeServices
+
+''' <summary>
+''' Running a test from the main window as a user does: pick a member and a constructor, enter the
+''' parameters through the input dialog, execute, read the results.
+''' </summary>
+Public Class ExecuteTests
+    Implements IDisposable
+
+    Private ReadOnly _window As tester
+
+    Public Sub New()
+        TesterTests.Runtime(Of IConfigurationService)().SaveThreadModel(True)
+        _window = TesterTests.OpenWindow(TypeServicesTests.TargetPath)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _window.Dispose()
+    End Sub
+
+    Private Shared Function Controls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return ObjectDisplayTests.All(parent)
+    End Function
+
+    ''' <summary>Opens the input dialog of a grid row, as a click on its "Edit..." cell does, and drives it.</summary>
+    Friend Shared Sub EditRow(ByVal grid As DataGridView, ByVal row As Integer, ByVal ParamArray handlers() As Action(Of Form))
+        grid.CurrentCell = grid(0, row)
+        Dim onCellClick As MethodInfo = GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dialogs.Drive(Sub() onCellClick.Invoke(grid, New Object() {New DataGridViewCellEventArgs(0, row)}), handlers)
+    End Sub
+
+    ''' <summary>Types text into the dialog's input box or combo, as the keyboard does, and presses Ok.</summary>
+    Friend Shared Function Typed(ByVal text As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim input As Control = Controls(f).First(Function(c) "Input".Equals(c.Tag) OrElse TypeOf c Is ComboBox)
+                   input.Text = text
+                   If TypeOf input Is ComboBox Then
+                       GetType(ComboBox).GetMethod("OnTextUpdate", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(input, New Object() {EventArgs.Empty})
+                   End If
+                   Dialogs.Find(Of Button)(f, "btnOk").PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>Picks an item of the dialog's combo, as a user's selection does, and presses Ok.</summary>
+    Friend Shared Function Picked(ByVal item As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim combo As ComboBox = Controls(f).OfType(Of ComboBox)().Single()
+                   combo.SelectedItem = item
+                   GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(combo, New Object() {EventArgs.Empty})
+                   Dialogs.Find(Of Button)(f, "btnOk").PerformClick()
+               End Sub
+    End Function
+
+    Private Function Inputs(ByVal grid As DataGridView) As Object()
+        Return CType(grid.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r(2)).ToArray()
+    End Function
+
+    Private Sub Execute(ByVal ParamArray handlers() As Action(Of Form))
+        Dialogs.Drive(Sub() _window.tsbExecute.PerformClick(), handlers)
+    End Sub
+
+    <Fact>
+    Public Sub StaticMethodReturnsItsResult()
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Twice(System.Int32) System.Int32")
+        EditRow(_window.dgMethod, 0, Typed("21"))
+        Execute()
+        Assert.Equal("Results --Int32", _window.lblDisplay.Text)
+        Assert.Equal("42", CStr(_window.displayResults.SelectedObject))
+    End Sub
+
+    <Fact>
+    Public Sub ConstructorThenInstanceMethodWithParameters()
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Add(System.Int32,System.String) System.Int32")
+        _window.cmbConstructors.SelectedItem = "New(Calculator(System.Int32)"
+        EditRow(_window.dgConstructor, 0, Typed("5"))
+        EditRow(_window.dgMethod, 0, Typed("3"))
+        EditRow(_window.dgMethod, 1, Typed("4"))
+        Execute()
+        Assert.Equal("12", CStr(_window.displayResults.SelectedObject))
+        Execute()
+        Assert.Equal("19", CStr(_window.displayResults.SelectedObject))
+    End Sub
+
+    <Fact>
+    Public Sub OutParameterIsWrittenBackAndVoidCallShowsTheTestObject()
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Divide(System.Int32,System.Int32,System.Int32&) System.Void")
+        EditRow(_window.dgMethod, 0, Typed("7"))
+        EditRow(_window.dgMethod, 1, Typed("2"))
+        EditRow(_window.dgMethod, 2, Picked("<Null>"))
+        Execute()
+        Assert.Equal(CObj(1), Inputs(_window.dgMethod)(2))
+        Dim calc As Sample.Math.Calculator = Assert.IsType(Of Sample.Math.Calculator)(_window.displayResults.SelectedObject)
+        Assert.Equal(3, calc.Total)
+    End Sub
+
+    <Fact>
+    Public Sub ExceptionShowsTheErrorDialog()
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Divide(System.Int32,System.Int32,System.Int32&) System.Void")
+        EditRow(_window.dgMethod, 0, Typed("7"))
+        EditRow(_window.dgMethod, 1, Typed("0"))
+        EditRow(_window.dgMethod, 2, Picked("<Null>"))
+        Dim shown As String = Nothing
+        Execute(Sub(f)
+                    shown = f.Text & ": " & Controls(f).OfType(Of TextBox)().First(Function(t) t.Name = "txtErr").Text
+                    f.Close()
+                End Sub)
+        Assert.StartsWith("Execution Error: ", shown)
+        Assert.Contains(New DivideByZeroException().Message, shown)
+    End Sub
+
+    <Fact>
+    Public Sub BackgroundWorkerRunsTheTestToo()
+        TesterTests.Runtime(Of IConfigurationService)().SaveThreadModel(False)
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Twice(System.Int32) System.Int32")
+        EditRow(_window.dgMethod, 0, Typed("4"))
+        Execute()
+        Dim until As Date = Now.AddSeconds(10)
+        While _window.lblDisplay.Text <> "Results --Int32" AndAlso Now < until
+            Application.DoEvents()
+        End While
+        Assert.Equal("8", CStr(_window.displayResults.SelectedObject))
+    End Sub
+
+    <Fact>
+    Public Sub GenericMethodTakesItsTypeArgumentAsAParameter()
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Echo(T) T")
+        EditRow(_window.dgMethod, 0, Typed("System.String"))
+        EditRow(_window.dgMethod, 1, Typed("hello"))
+        Execute()
+        Assert.Equal("hello", CStr(_window.displayResults.SelectedObject))
+    End Sub
+
+    <Fact>
+    Public Sub ListResultIsShownInTheDataGrid()
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Words(System.String) System.Collections.Generic.List`1[System.String]")
+        EditRow(_window.dgMethod, 0, Typed("a b c"))
+        Execute()
+        Assert.Equal("DataGridViewVisualizer", _window.displayResults.CurrentVisualizer)
+        Assert.Equal(3, Controls(_window.displayResults).OfType(Of DataGridView)().Single().Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub InputDialogConvertsPrimitivesEnumsAndTypesAndRefusesBadText()
+        Dim parm As New ParmInfo With {.Name = "x", .ParmType = GetType(Integer)}
+        Dim input As New TestInputDisplay(parm, Nothing)
+        Dim stayedOpen As Boolean
+        Dialogs.Drive(Sub() input.ShowDialog(),
+                      Sub(f)
+                          Typed("abc")(f)
+                          stayedOpen = f.Visible
+                          Typed("12")(f)
+                      End Sub)
+        Assert.True(stayedOpen)
+        Assert.Equal(CObj(12), input.ReturnValue)
+
+        input = New TestInputDisplay(New ParmInfo With {.Name = "o", .ParmType = GetType(Sample.Math.Options)}, Nothing)
+        Dialogs.Drive(Sub() input.ShowDialog(),
+                      Sub(f)
+                          Dim list As ListBox = Controls(f).OfType(Of ListBox)().Single()
+                          list.SelectedItems.Add(Sample.Math.Options.Fast)
+                          list.SelectedItems.Add(Sample.Math.Options.Loud)
+                          Dialogs.Find(Of Button)(f, "btnOk").PerformClick()
+                      End Sub)
+        Assert.Equal(CObj(Sample.Math.Options.Fast Or Sample.Math.Options.Loud), input.ReturnValue)
+
+        input = New TestInputDisplay(New ParmInfo With {.Name = "t", .ParmType = GetType(Type)}, Nothing)
+        Dialogs.Drive(Sub() input.ShowDialog(), Typed("Sample.Math.Calculator"))
+        Assert.Same(GetType(Sample.Math.Calculator), input.ReturnValue)
+    End Sub
+End Class
