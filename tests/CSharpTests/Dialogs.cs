@@ -59,6 +59,17 @@ namespace ClassMaster.Tests
             return (T)parent.Controls.Find(name, true).Single();
         }
 
+        /// <summary>Answers a file dialog with a path, typed into its file name box.</summary>
+        public static Action<Form> ChooseFile(string path)
+        {
+            return f =>
+            {
+                IEnumerable<Control> all = ObjectDisplayTests.All(f);
+                all.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = path;
+                all.OfType<Button>().First(b => b.Text == "Open" || b.Text == "Save").PerformClick();
+            };
+        }
+
         /// <summary>All the text a dialog shows, for checking its message.</summary>
         public static string Text(Control c)
         {

@@ -171,4 +171,61 @@ Public Class ExecuteTests
         Dialogs.Drive(Sub() input.ShowDialog(), Typed("Sample.Math.Calculator"))
         Assert.Same(GetType(Sample.Math.Calculator), input.ReturnValue)
     End Sub
+
+    Private Sub WaitForSelection(ByVal text As String)
+        Dim until As Date = Now.AddSeconds(10)
+        While (_window.tvAsmView.SelectedNode Is Nothing OrElse _window.tvAsmView.SelectedNode.Text <> text) AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.Equal(text, _window.tvAsmView.SelectedNode.Text)
+    End Sub
+
+    <Fact>
+    Public Sub OutputSavedToClipboardAndGotoFromDisplayAndClipboardSelectTheType()
+        IxbeRix.ClipBoard.ObjectClipBoard.ClipObjects.Clear()
+        tester._appSettings.SaveOutputToClipboard = True
+        tester._appSettings.Save()
+        Try
+            TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Reset() System.Void")
+            Execute()
+        Finally
+            tester._appSettings.SaveOutputToClipboard = False
+            tester._appSettings.Save()
+        End Try
+        Dim key As String = Assert.Single(IxbeRix.ClipBoard.ObjectClipBoard.ClipObjects.Keys.Cast(Of String)())
+        Assert.Matches("^Sample\.Math\.Calculator\.Reset \(\d\d:\d\d:\d\d\)$", key)
+
+        Dialogs.Find(Of ToolStrip)(_window.displayResults, "tsDisplay").Items("tsbGoto").PerformClick()
+        WaitForSelection("Sample.Math.Calculator")
+
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Reset() System.Void")
+        Dialogs.Drive(Sub() _window.tsbViewClipboard.PerformClick(),
+                      Sub(f) Dialogs.Find(Of ToolStrip)(f, "tsDisplay").Items("tsbGoto").PerformClick())
+        WaitForSelection("Sample.Math.Calculator")
+    End Sub
+
+    <Fact>
+    Public Sub XPathQueryLoadsAFileQueriesItAndViewsTheXml()
+        Dim file As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(file, "<a><b>1</b><b>2</b></a>")
+        Dim shown As String = Nothing
+        Using query As New XPathQuery(GetType(Xml.XmlNodeList))
+            Dialogs.Drive(Sub() query.ShowDialog(),
+                          Sub(f)
+                              query.butBrowse.PerformClick()
+                              query.butXmlView.PerformClick()
+                              query.txtQuery.Text = "//b"
+                              GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(query.txtQuery, New Object() {New KeyPressEventArgs("b"c)})
+                              query.butGo.PerformClick()
+                              shown = Controls(query.od).OfType(Of TextBox)().Single(Function(t) t.Visible).Text
+                              query.butOk.PerformClick()
+                          End Sub,
+                          Dialogs.ChooseFile(file),
+                          Sub(viewer) viewer.Close())
+            Assert.Equal(2, CType(query.ReturnObject, Xml.XmlNodeList).Count)
+            Assert.Equal("<a><b>1</b><b>2</b></a>", query.txtSource.Text)
+        End Using
+        Assert.Contains("<b>2</b>", shown)
+    End Sub
 End Class

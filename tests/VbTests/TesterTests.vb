@@ -22,6 +22,10 @@ Public Class TesterTests
         Start.statusInfo = "Not activated"
         ' Shared by design: the program opens one main window a run, the tests several.
         tester.CurrentTypeName = Nothing
+        ' Windows of earlier tests stay subscribed to the runtime's shared notifications.
+        For Each notification As String In New String() {"GotoRequested", "OptionsChanged"}
+            GetType(Notification).GetField(notification, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+        Next
         Dim window As New tester(New ClassSplash)
         window.Show()
         Application.DoEvents()
