@@ -23,6 +23,7 @@ namespace Sample.Math
         private static void Secret() { }
         protected int Guarded() { return 0; }
         public T Echo<T>(T value) { return value; }
+        public Calculator Merge(Calculator other) { Total += other.Total; return this; }
     }
 
     [Flags]
