@@ -45,12 +45,16 @@ Public Class ExecuteTests
                End Sub
     End Function
 
-    ''' <summary>Picks an item of the dialog's combo, as a user's selection does, and presses Ok.</summary>
+    ''' <summary>Picks an item of the dialog's combo, as a user's selection does.</summary>
+    Friend Shared Sub Pick(ByVal f As Form, ByVal item As String)
+        Dim combo As ComboBox = Controls(f).OfType(Of ComboBox)().Single()
+        combo.SelectedItem = item
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(combo, New Object() {EventArgs.Empty})
+    End Sub
+
     Friend Shared Function Picked(ByVal item As String) As Action(Of Form)
         Return Sub(f)
-                   Dim combo As ComboBox = Controls(f).OfType(Of ComboBox)().Single()
-                   combo.SelectedItem = item
-                   GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(combo, New Object() {EventArgs.Empty})
+                   Pick(f, item)
                    Dialogs.Find(Of Button)(f, "btnOk").PerformClick()
                End Sub
     End Function
@@ -170,6 +174,31 @@ Public Class ExecuteTests
         input = New TestInputDisplay(New ParmInfo With {.Name = "t", .ParmType = GetType(Type)}, Nothing)
         Dialogs.Drive(Sub() input.ShowDialog(), Typed("Sample.Math.Calculator"))
         Assert.Same(GetType(Sample.Math.Calculator), input.ReturnValue)
+    End Sub
+
+    <Fact>
+    Public Sub StringFromAFileOrItsNameAndThePreview()
+        Dim file As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(file, "from a file")
+        Dim input As New TestInputDisplay(New ParmInfo With {.Name = "s", .ParmType = GetType(String)}, Nothing)
+        Dim previewed As Object = Nothing
+        Dialogs.Drive(Sub() input.ShowDialog(),
+                      Sub(f)
+                          Pick(f, "<Get from contents of a file...>")
+                          Dialogs.Find(Of Button)(f, "butDisplayParm").PerformClick()
+                          Dialogs.Find(Of Button)(f, "btnOk").PerformClick()
+                      End Sub,
+                      Dialogs.ChooseFile(file),
+                      Sub(viewer)
+                          previewed = Dialogs.Find(Of IxbeRix.Controls.ObjectDisplay)(viewer, "displayParms").SelectedObject
+                          viewer.Close()
+                      End Sub)
+        Assert.Equal("from a file", previewed)
+        Assert.Equal("from a file", input.ReturnValue)
+
+        input = New TestInputDisplay(New ParmInfo With {.Name = "s", .ParmType = GetType(String)}, Nothing)
+        Dialogs.Drive(Sub() input.ShowDialog(), Picked("<Get from file name...>"), Dialogs.ChooseFile(file))
+        Assert.Equal(file, input.ReturnValue)
     End Sub
 
     Private Sub WaitForSelection(ByVal text As String)

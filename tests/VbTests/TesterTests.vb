@@ -97,8 +97,22 @@ Public Class TesterTests
     End Sub
 
     <Fact>
+    Public Sub AboutBoxShowsTitleAndVersion()
+        _window = OpenWindow()
+        Dim about As String = Nothing
+        Dialogs.Drive(Sub() _window.tsmiAbout.PerformClick(),
+                      Sub(f)
+                          about = Dialogs.Text(f)
+                          f.Close()
+                      End Sub)
+        Assert.Contains("ClassMaster", about)
+        Assert.Contains("Version " & GetType(tester).Assembly.GetName().Version.ToString(), about)
+    End Sub
+
+    <Fact>
     Public Sub ClosingSavesFavoritesLayoutAndLastTestAndANewWindowRestoresThem()
         tester._appSettings.SaveLastExecute = True
+        tester._appSettings.Favorites = Nothing
         tester._appSettings.Save()
         Runtime(Of IConfigurationService)().SaveThreadModel(True)
         _window = OpenWindow(TypeServicesTests.TargetPath)
