@@ -218,7 +218,8 @@ Friend Class TestScript
         If p.IsGeneric Then
           types.Add(CType(Me.ConstrParameters(p.Position), Type))
         Else
-          nonGenerics.Add(p.ParmType)
+          ' A parameter typed by a type parameter takes the type argument given for it.
+          nonGenerics.Add(If(p.ParmType.IsGenericParameter, types(p.ParmType.GenericParameterPosition), p.ParmType))
         End If
       Next
       constructed = CType(_objType.GetGenericTypeDefinition.MakeGenericType(types.ToArray), Type)

@@ -139,6 +139,17 @@ Public Class ExecuteTests
     End Sub
 
     <Fact>
+    Public Sub GenericTypeTakesItsTypeArgumentAsAConstructorParameter()
+        TesterTests.SelectMember(_window, "Sample.Math.Box`1", Nothing)
+        _window.cmbConstructors.SelectedItem = "New(Box`1(T)"
+        EditRow(_window.dgConstructor, 0, Typed("System.String"))
+        EditRow(_window.dgConstructor, 1, Typed("boxed"))
+        Execute()
+        Dim box As Sample.Math.Box(Of String) = Assert.IsType(Of Sample.Math.Box(Of String))(_window.displayResults.SelectedObject)
+        Assert.Equal("boxed", box.Content)
+    End Sub
+
+    <Fact>
     Public Sub ListResultIsShownInTheDataGrid()
         TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Words(System.String) System.Collections.Generic.List`1[System.String]")
         EditRow(_window.dgMethod, 0, Typed("a b c"))
