@@ -13,6 +13,9 @@ Module Start
     Sub Main()
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
+        ' Mono ends the program on an exception that escapes an event handler; like .NET, the
+        ' error is shown instead and the program goes on.
+        AddHandler Application.ThreadException, Sub(sender, e) If New ThreadExceptionDialog(e.Exception).ShowDialog() = DialogResult.Abort Then Application.Exit()
 
         Dim splashScreen As New ClassSplash
         ' The mutex is named after the entry assembly's full name (name, version, culture, key).
