@@ -222,7 +222,7 @@ Public Class ExecuteTests
     End Sub
 
     <Fact>
-    Public Sub OutputSavedToClipboardAndGotoFromDisplayAndClipboardSelectTheType()
+    Public Sub OutputSavedToClipboardThenGotoAndPickFromTheClipboard()
         IxbeRix.ClipBoard.ObjectClipBoard.ClipObjects.Clear()
         tester._appSettings.SaveOutputToClipboard = True
         tester._appSettings.Save()
@@ -243,6 +243,11 @@ Public Class ExecuteTests
         Dialogs.Drive(Sub() _window.tsbViewClipboard.PerformClick(),
                       Sub(f) Dialogs.Find(Of ToolStrip)(f, "tsDisplay").Items("tsbGoto").PerformClick())
         WaitForSelection("Sample.Math.Calculator")
+
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Reset() System.Void")
+        Dialogs.Drive(Sub() _window.tsbViewClipboard.PerformClick(), Sub(f) Dialogs.Find(Of Button)(f, "btnTest").PerformClick())
+        Assert.Equal("Sample.Math.Calculator", _window.tvAsmView.SelectedNode.Text)
+        Assert.Same(IxbeRix.ClipBoard.ObjectClipBoard.GetObject(key), _window.displayResults.SelectedObject)
     End Sub
 
     <Fact>
