@@ -59,7 +59,7 @@ Public Class ExecuteTests
                End Sub
     End Function
 
-    Private Function Inputs(ByVal grid As DataGridView) As Object()
+    Friend Shared Function Inputs(ByVal grid As DataGridView) As Object()
         Return CType(grid.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r(2)).ToArray()
     End Function
 

@@ -41,10 +41,6 @@ Public Class ScriptAndOptionsTests
         Return node
     End Function
 
-    Private Shared Function Inputs(ByVal grid As DataGridView) As Object()
-        Return CType(grid.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r(2)).ToArray()
-    End Function
-
     <Theory>
     <InlineData(False)>
     <InlineData(True)>
@@ -62,8 +58,8 @@ Public Class ScriptAndOptionsTests
         Grouped(group)
         Dialogs.Drive(Sub() _window.tsmiOpenScript.PerformClick(), Dialogs.ChooseFile(_script))
         Assert.Equal(add.FullPath, _window.tvAsmView.SelectedNode.FullPath)
-        Assert.Equal(New Object() {5}, Inputs(_window.dgConstructor))
-        Assert.Equal(New Object() {3, "4"}, Inputs(_window.dgMethod))
+        Assert.Equal(New Object() {5}, ExecuteTests.Inputs(_window.dgConstructor))
+        Assert.Equal(New Object() {3, "4"}, ExecuteTests.Inputs(_window.dgMethod))
         Dialogs.Drive(Sub() _window.tsbExecute.PerformClick())
         Assert.Equal("12", CStr(_window.displayResults.SelectedObject))
     End Sub
