@@ -4,7 +4,7 @@
 set -eo pipefail
 cd "$(dirname "$0")"
 dotnet build ClassMaster.slnx -nologo -v q -clp:ErrorsOnly
-runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net472"
 results=$(mktemp -d)
 # Settings (ApplicationSettingsBase) live under $HOME: the tests get a fresh one.
 export HOME="$results/home" MONO_IOMAP=all
@@ -12,8 +12,12 @@ mkdir -p "$HOME"
 status=0
 for dir in tests/*Tests; do
   name=$(basename "$dir")
-  dll="$dir/bin/Debug/$name.dll"
-  timeout 900 xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "$results/$name.xml" || status=1
+  bin="$dir/bin/Debug"
+  # The runner runs from the tests' own folder with their configuration and no second AppDomain:
+  # Mono can deadlock unloading one while its timer thread is aborted.
+  cp "$runner"/xunit.console.exe "$runner"/xunit.runner.*.dll "$bin"/
+  cp "$bin/$name.dll.config" "$bin/xunit.console.exe.config"
+  timeout 900 xvfb-run -a mono "$bin/xunit.console.exe" "$bin/$name.dll" -noappdomain -parallel none -xml "$results/$name.xml" || status=1
 done
 python3 - "$results" <<'PY'
 import glob, sys, xml.etree.ElementTree as ET

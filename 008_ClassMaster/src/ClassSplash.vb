@@ -5,15 +5,17 @@ Public Class ClassSplash
     Inherits Form
 
     Private lblTitle As Label
+    Private _title As String
 
     Public Sub New()
-        Dim name As Reflection.AssemblyName = Reflection.Assembly.GetExecutingAssembly().GetName()
+        Dim program As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
+        _title = CType(Attribute.GetCustomAttribute(program, GetType(Reflection.AssemblyTitleAttribute)), Reflection.AssemblyTitleAttribute).Title
         lblTitle = New Label
         lblTitle.Name = "lblTitle"
         lblTitle.Dock = DockStyle.Fill
         lblTitle.TextAlign = ContentAlignment.MiddleCenter
         lblTitle.Font = New Font(FontFamily.GenericSansSerif, 14, FontStyle.Bold)
-        lblTitle.Text = My.Application.Info.Title & vbCrLf & "Version " & name.Version.ToString()
+        lblTitle.Text = _title & vbCrLf & "Version " & program.GetName().Version.ToString()
         Controls.Add(lblTitle)
         BackColor = Color.White
         ClientSize = New Size(360, 160)
@@ -29,7 +31,7 @@ Public Class ClassSplash
         FormBorderStyle = FormBorderStyle.FixedDialog
         MaximizeBox = False
         MinimizeBox = False
-        Text = "About " & My.Application.Info.Title
+        Text = "About " & _title
         KeyPreview = True
         AddHandler lblTitle.Click, Sub() Close()
         AddHandler KeyDown, Sub(s, e) If e.KeyCode = Keys.Escape Then Close()
