@@ -316,6 +316,7 @@ namespace ActivationSupport
     {
     }
 
+    // Licence-server stand-in: there is no licence server here, so it refuses every call (false, null or 0).
     internal class RegistrationClient
     {
         private string _responseText;

@@ -220,7 +220,14 @@ Public Class TestDisplay
         End Select
     End Sub
     Friend Function GetExceptionMessage(ByVal e As Exception, ByVal parentMessage As String) As String
-        Return ExceptionHelper.GetExceptionMessage(e, parentMessage)
+        If Not e Is Nothing Then
+            parentMessage += " " + e.Message + vbLf
+            If Not e.InnerException Is Nothing Then
+                Return GetExceptionMessage(e.InnerException, parentMessage)
+            Else : Return parentMessage
+            End If
+        Else : Return String.Empty
+        End If
     End Function
 
 End Class

@@ -1,5 +1,6 @@
-// Stand-in for the licence server: there is no licence server here, so this proxy answers every
-// call as a server that refuses (false, null or 0) and never confirms a key.
+// Stand-in for the licence server's SOAP proxy: it answers every call as a server that refuses
+// (false, null or 0) and never confirms a key. Nothing calls it; ActivationHelper goes through
+// RegistrationClient (clsActivationWrapper.cs), the licence-server stand-in.
 using System;
 using System.Data;
 
