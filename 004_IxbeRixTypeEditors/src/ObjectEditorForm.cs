@@ -34,11 +34,12 @@ namespace IxbeRix.TypeEditors
 		}
 
 		/// <summary>
-		/// The object as the display holds it, edits included.
+		/// The object as the display holds it, edits included, once the form ended with Ok;
+		/// otherwise the value it was opened with.
 		/// </summary>
 		public object EditedValue
 		{
-			get { return objectDisplay.SelectedObject; }
+			get { return DialogResult == DialogResult.OK ? objectDisplay.SelectedObject : _value; }
 		}
 
 		private void ObjectEditorForm_Load(object sender, EventArgs e)

@@ -118,7 +118,7 @@ Public Class TestInputDisplay
         If _paramType.IsEnum Then
             CreateEnumListBox()
             Exit Sub
-        ElseIf _paramType.IsPrimitive Then
+        ElseIf _paramType.IsPrimitive Or _paramType Is GetType(Decimal) Or _paramType Is GetType(DateTime) Then
             CreateInput()
             Exit Sub
         ElseIf _paramType Is GetType(String) Then

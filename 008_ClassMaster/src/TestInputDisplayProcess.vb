@@ -29,7 +29,7 @@ Public Class TestInputDisplayProcess
             Dim tie As New TestInputEnumType(_ccc, _type)
             _returnValue = tie.GetReturnType
             _inputValid = tie.InputValid
-        ElseIf _type.IsPrimitive Then
+        ElseIf _type.IsPrimitive Or _type Is GetType(Decimal) Or _type Is GetType(DateTime) Then
             Dim tiv As New TestInputValueType(_ccc, _type)
             _returnValue = tiv.GetReturnType
             _inputValid = tiv.InputValid

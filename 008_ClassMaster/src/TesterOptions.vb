@@ -108,9 +108,10 @@ Public Class TesterOptions
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         SaveSettings()
-        Close()
-        ' Listeners are told only after the settings have been saved and the dialog has closed.
+        ' Listeners are told once the settings have been saved and before the dialog closes: under
+        ' Mono, Close repaints the owner at once, and its tree must already follow the new settings.
         Runtime.Notification.SendOptionsChanged(New System.EventArgs())
+        Close()
 
     End Sub
 

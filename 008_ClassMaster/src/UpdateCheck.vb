@@ -26,9 +26,9 @@ Public Class UpdateCheck
     End Sub
 
     Private Sub BackgroundUpdateChecker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _backgroundUpdateChecker.RunWorkerCompleted
-        ' A null or empty result is stored as String.Empty, so callers get "" when no newer
-        ' version is reported.
-        If Not String.IsNullOrEmpty(e.Result) Then
+        ' A null or empty result, or an error, is stored as String.Empty, so callers get "" when no
+        ' newer version is reported. e.Result throws when there is an error, so it is read only without one.
+        If IsNothing(e.Error) AndAlso Not String.IsNullOrEmpty(e.Result) Then
             _result = e.Result
         Else
             _result = String.Empty
@@ -66,7 +66,7 @@ Public Class UpdateCheck
     End Sub
 
     Private Sub BackgroundDownloader_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _backgroundDownLoader.RunWorkerCompleted
-        If Not IsNothing(e.Result) Then
+        If IsNothing(e.Error) AndAlso Not IsNothing(e.Result) Then
             _result = e.Result
         Else
             _result = Nothing

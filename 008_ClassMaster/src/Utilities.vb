@@ -41,7 +41,7 @@ Namespace Global.IxbeRix.Utilities
             For Each arg As Type In t.GetGenericArguments()
                 args.Add(GetTypeName(arg))
             Next
-            Return t.Name.Substring(0, t.Name.IndexOf("`"c)) & "<" & String.Join(",", args.ToArray()) & ">"
+            Return t.Name.Split("`"c)(0) & "<" & String.Join(",", args.ToArray()) & ">"
         End Function
     End Class
 

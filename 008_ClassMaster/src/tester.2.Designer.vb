@@ -206,6 +206,7 @@ Partial Class tester
         '
         'tsmiSearchGoogle
         '
+        Me.tsmiSearchGoogle.Enabled = False
         Me.tsmiSearchGoogle.Image = CType(resources.GetObject("tsmiSearchGoogle.Image"), System.Drawing.Image)
         Me.tsmiSearchGoogle.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.tsmiSearchGoogle.Name = "tsmiSearchGoogle"
@@ -214,6 +215,7 @@ Partial Class tester
         '
         'tsmiSearchMSDN
         '
+        Me.tsmiSearchMSDN.Enabled = False
         Me.tsmiSearchMSDN.Image = CType(resources.GetObject("tsmiSearchMSDN.Image"), System.Drawing.Image)
         Me.tsmiSearchMSDN.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.tsmiSearchMSDN.ImageTransparentColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(35, Byte), Integer), CType(CType(251, Byte), Integer))

@@ -91,6 +91,8 @@ Partial Public Class tester
         tvAsmView.CollapseAll()
         tvAsmView.BeginUpdate()
         tvAsmView.Nodes.Clear()
+        ' Under Mono the removed node stays selected; .NET has none once the nodes are cleared.
+        tvAsmView.SelectedNode = Nothing
 
         If Not tvAsmView.Nodes.ContainsKey("Assemblies") Then
             With tvAsmView.Nodes.Add("Assemblies", "Assemblies")
@@ -374,6 +376,8 @@ Partial Public Class tester
             ' Documentation and search lookups are disabled on assembly and root nodes.
             tsbMSDN.Enabled = Not (TypeImageList.IsAssembly(e.Node.ImageKey) Or TypeImageList.IsAssemblies(e.Node.ImageKey))
             tsbGoogle.Enabled = tsbMSDN.Enabled
+            tsmiSearchMSDN.Enabled = tsbMSDN.Enabled
+            tsmiSearchGoogle.Enabled = tsbMSDN.Enabled
             If Not IsNothing(dgMethod.DataSource) Then
                 dgMethod.DataSource.Clear()
             End If

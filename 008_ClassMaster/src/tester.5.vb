@@ -43,7 +43,9 @@ Partial Public Class tester
         upgMsi = Nothing
         upd.ActionType = UpdateCheck.UpdateAction.CheckForUpdates
         upd.ShowDialog()
-        If Not IsNothing(upd.ActionResult) AndAlso CStr(upd.ActionResult).Length > 0 Then
+        If upd.ErrorInfo.Length > 0 Then
+            MessageBox.Show("Error checking for ClassMaster updates: " & upd.ErrorInfo, "ClassMaster Updates", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        ElseIf Not IsNothing(upd.ActionResult) AndAlso CStr(upd.ActionResult).Length > 0 Then
             Dim updDlgResp As DialogResult
             updDlgResp = MessageBox.Show("ClassMaster version " & upd.ActionResult.ToString & " is available. Do wish to download and install?", "ClassMaster Updates", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If updDlgResp = DialogResult.Yes Then
@@ -151,7 +153,7 @@ Partial Public Class tester
         Dim frmOptions As TesterOptions = New TesterOptions
         frmOptions.ShowDialog(Me)
         frmOptions.Dispose()
-        If Not _nodeSearcher.FindNodeForFavorite(GetNormalizeFavoritePath(tvAsmView.SelectedNode), _appSettings.GroupByNamespace) Then
+        If IsNothing(tvAsmView.SelectedNode) OrElse Not _nodeSearcher.FindNodeForFavorite(GetNormalizeFavoritePath(tvAsmView.SelectedNode), _appSettings.GroupByNamespace) Then
             ClearAll()
         End If
     End Sub

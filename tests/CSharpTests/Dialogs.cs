@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 
 namespace ClassMaster.Tests
@@ -70,10 +71,11 @@ namespace ClassMaster.Tests
             };
         }
 
-        /// <summary>All the text a dialog shows, for checking its message.</summary>
+        /// <summary>All the text a dialog shows, for checking its message; Mono's message box draws its own.</summary>
         public static string Text(Control c)
         {
-            return c.Text + " " + string.Join(" ", c.Controls.Cast<Control>().Select(Text));
+            FieldInfo message = c.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
+            return c.Text + " " + (message == null ? "" : message.GetValue(c) + " ") + string.Join(" ", c.Controls.Cast<Control>().Select(Text));
         }
     }
 }

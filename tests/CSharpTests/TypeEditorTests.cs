@@ -86,6 +86,17 @@ namespace ClassMaster.Tests
         }
 
         [Fact]
+        public void CancelGivesBackTheValueTheEditorOpenedWith()
+        {
+            object result = Edit("Note", typeof(XmlUITypeEditor), f =>
+            {
+                ObjectDisplayTests.All(f).OfType<TextBox>().Single(t => t.Visible).Text = "changed";
+                Dialogs.Find<Button>(f, "btnCancel").PerformClick();
+            });
+            Assert.Equal("hello", result);
+        }
+
+        [Fact]
         public void CollectionEditorListsShowsTheSelectedItemAndAdds()
         {
             object selected = null;

@@ -24,6 +24,7 @@ namespace Sample.Math
         protected int Guarded() { return 0; }
         public T Echo<T>(T value) { return value; }
         public Calculator Merge(Calculator other) { Total += other.Total; return this; }
+        public static DateTime Later(DateTime day, decimal days) { return day.AddDays((double)days); }
     }
 
     [Flags]
@@ -76,6 +77,7 @@ namespace Sample.Text
             foreach (string w in text.Split(' ')) d[w] = d.ContainsKey(w) ? d[w] + 1 : 1;
             return d;
         }
+        public Dictionary<string, int>.KeyCollection Words(string text) { return Count(text).Keys; }
     }
 
     public class Failure : ApplicationException { }

@@ -159,6 +159,14 @@ Public Class ExecuteTests
     End Sub
 
     <Fact>
+    Public Sub ResultOfATypeNestedInAGenericOneIsShown()
+        TesterTests.SelectMember(_window, "Sample.Text.Joiner", "Words(System.String) System.Collections.Generic.Dictionary`2+KeyCollection[System.String,System.Int32]")
+        EditRow(_window.dgMethod, 0, Typed("a b a"))
+        Execute()
+        Assert.Equal("Results --KeyCollection<String,Int32>", _window.lblDisplay.Text)
+    End Sub
+
+    <Fact>
     Public Sub InputDialogConvertsPrimitivesEnumsAndTypesAndRefusesBadText()
         Dim parm As New ParmInfo With {.Name = "x", .ParmType = GetType(Integer)}
         Dim input As New TestInputDisplay(parm, Nothing)
@@ -185,6 +193,15 @@ Public Class ExecuteTests
         input = New TestInputDisplay(New ParmInfo With {.Name = "t", .ParmType = GetType(Type)}, Nothing)
         Dialogs.Drive(Sub() input.ShowDialog(), Typed("Sample.Math.Calculator"))
         Assert.Same(GetType(Sample.Math.Calculator), input.ReturnValue)
+    End Sub
+
+    <Fact>
+    Public Sub DecimalAndDateTimeAreTypedAsText()
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Later(System.DateTime,System.Decimal) System.DateTime")
+        EditRow(_window.dgMethod, 0, Typed("2026-12-15"))
+        EditRow(_window.dgMethod, 1, Typed("10"))
+        Execute()
+        Assert.Equal(New Date(2026, 12, 25), CDate(_window.displayResults.SelectedObject))
     End Sub
 
     <Fact>

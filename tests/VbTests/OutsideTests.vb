@@ -31,6 +31,25 @@ Public Class OutsideTests
     End Sub
 
     <Fact>
+    Public Sub UpdateCheckWithoutTheServiceReportsTheError()
+        _window = TesterTests.OpenWindow()
+        Dim message As String = Nothing
+        Using giveUp As New Timer With {.Interval = 10000}
+            Dialogs.Drive(Sub() _window.tsmiChkForUpdates.PerformClick(),
+                          Sub(f)
+                              ' The checking dialog closes itself once the check fails; a stuck one is closed here.
+                              AddHandler giveUp.Tick, Sub() f.Close()
+                              giveUp.Start()
+                          End Sub,
+                          Sub(f)
+                              message = Dialogs.Text(f)
+                              f.Close()
+                          End Sub)
+        End Using
+        Assert.Contains("Error checking for ClassMaster updates", message)
+    End Sub
+
+    <Fact>
     Public Sub RefusedKeyLeavesTheUnlockMenu()
         _window = TesterTests.OpenWindow(TypeServicesTests.TargetPath)
         Assert.True(_window.tsmiUnlockTrialVersion.Available)
@@ -55,5 +74,16 @@ Public Class OutsideTests
         TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Reset() System.Void")
         Assert.Throws(Of ComponentModel.Win32Exception)(Sub() _window.tsmiSearchGoogle.PerformClick())
         Assert.Throws(Of ComponentModel.Win32Exception)(Sub() _window.tsmiSearchMSDN.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub ToolsMenuSearchesAreOffOnTheRootAndAssemblyNodes()
+        _window = TesterTests.OpenWindow(TypeServicesTests.TargetPath)
+        TesterTests.SelectMember(_window, "Sample.Math.Calculator", "Reset() System.Void")
+        Assert.True(_window.tsmiSearchMSDN.Enabled AndAlso _window.tsmiSearchGoogle.Enabled)
+        For Each name As String In New String() {"Assemblies", "TestTarget"}
+            _window.tvAsmView.SelectedNode = _window.tvAsmView.Nodes(name)
+            Assert.False(_window.tsmiSearchMSDN.Enabled OrElse _window.tsmiSearchGoogle.Enabled)
+        Next
     End Sub
 End Class

@@ -119,6 +119,32 @@ Public Class ScriptAndOptionsTests
     End Sub
 
     <Fact>
+    Public Sub SwitchingTheGroupingWithATestChosenLeavesNothingSelected()
+        Grouped(False)
+        SelectCalculatorMember("Add(System.Int32,System.String) System.Int32")
+        _window.cmbConstructors.SelectedItem = "New(Calculator(System.Int32)"
+        Dialogs.Drive(Sub() _window.tsmiOptions.PerformClick(),
+                      Sub(f)
+                          Dialogs.Find(Of CheckBox)(f, "chkNamespaces").Checked = True
+                          Dialogs.Find(Of Button)(f, "btnOk").PerformClick()
+                      End Sub)
+        _window.cmbConstructors.Refresh()
+        Assert.Null(_window.tvAsmView.SelectedNode)
+    End Sub
+
+    <Fact>
+    Public Sub ContextMenuAddsAnAssemblyWithNothingSelected()
+        Grouped(False)
+        Dialogs.Drive(Sub() _window.ctxAddAssembly.PerformClick(),
+                      Sub(f)
+                          Dialogs.Find(Of Button)(f, "btnAdd").PerformClick()
+                          Dialogs.Find(Of Button)(f, "btnOk").PerformClick()
+                      End Sub,
+                      Dialogs.ChooseFile(GetType(Xunit.FactAttribute).Assembly.Location))
+        Assert.Contains("xunit.core", _window.tvAsmView.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+    End Sub
+
+    <Fact>
     Public Sub ContextMenuRemovesAnAssembly()
         _window = TesterTests.OpenWindow(TypeServicesTests.TargetPath, GetType(Xunit.FactAttribute).Assembly.Location)
         _window.tvAsmView.SelectedNode = _window.tvAsmView.Nodes("xunit.core")
