@@ -93,6 +93,8 @@ namespace IxbeRix.Controls
 			try
 			{
 				_lb.Items.Clear();
+				// A fresh list has no earlier selection to compare with.
+				_lastIndexSelected = -1;
 
 				AdjustListBoxItemHeight();
 				

@@ -29,7 +29,7 @@ namespace IxbeRix.Controls
 						clip;
 
 			if (leftBrace > -1 && rightBrace > -1)
-				res = selectedValue.Substring(leftBrace + 1, rightBrace - 1);
+				res = selectedValue.Substring(leftBrace + 1, rightBrace - leftBrace - 1);
 
 			switch (res.ToUpper())
 			{

@@ -48,8 +48,8 @@ namespace IxbeRix.Controls
 		{
 			try
 			{
-				// A null object shows as empty text; any conversion error is swallowed and leaves
-				// the previous text in place.
+				// A null object shows as empty text; a conversion error is swallowed and empties the
+				// box, while the loaded object stays the edited one.
 				_tb.Text = _objectToDisplay != null ? 
 					ConvertToText(_objectToDisplay) :
 					String.Empty;
@@ -57,7 +57,11 @@ namespace IxbeRix.Controls
 				_tb.BringToFront();
 			}
 			catch (Exception)
-			{}
+			{
+				object loaded = _objectToDisplay;
+				_tb.Text = String.Empty;
+				_objectToDisplay = loaded;
+			}
 		}
 
 		void OnTextChanged(object sender, EventArgs e)

@@ -237,6 +237,9 @@ namespace IxbeRix.Reflection {
 			il.Emit(OpCodes.Ldfld, (FieldInfo) instanceField);
 
 			il.Emit(OpCodes.Ldarg_1);
+			// FieldInfo.SetValue takes object, so value types must be boxed before the call.
+			if (fi.FieldType.IsValueType)
+				il.Emit(OpCodes.Box, fi.FieldType);
 
 			il.EmitCall(OpCodes.Callvirt, typeof(FieldInfo).GetMethod("SetValue", 
 				new Type [] { typeof(object),typeof(object) }),
@@ -589,11 +592,10 @@ namespace IxbeRix.Reflection {
 					pb.LinkedTypeBuilder = builder;
 					pb.Name = pi.Name;
 					pb.PropertyType = pi.PropertyType;
-					// When publicOnly is set, CanRead needs a public getter, but CanWrite is taken
-					// from pi.CanWrite without checking visibility. When publicOnly is not set,
-					// CanWrite needs a public setter. Any write reaches only the snapshot field.
+					// When publicOnly is set, CanRead and CanWrite need a public getter and setter;
+					// otherwise any accessor will do. Any write reaches only the snapshot field.
 					pb.CanRead = (publicOnly)? (pi.GetGetMethod() != null) : pi.CanRead;
-					pb.CanWrite = (publicOnly)? pi.CanWrite : (pi.GetSetMethod() != null);
+					pb.CanWrite = (publicOnly)? (pi.GetSetMethod() != null) : pi.CanWrite;
 					pb.CustomAttributes = pi.GetCustomAttributes(true);
 					BuildValueTypeProperty(pb);
 				}

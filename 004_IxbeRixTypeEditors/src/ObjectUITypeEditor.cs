@@ -49,6 +49,7 @@ namespace IxbeRix.TypeEditors
 			ShowEditor(frm, context);
 			// The dialog result is not checked; the form's EditedValue is taken either way.
 			value = frm.EditedValue;
+			frm.Dispose();
 
 			return base.EditValue (context, provider, value);
 		}

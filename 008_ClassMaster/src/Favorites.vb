@@ -139,9 +139,9 @@ Public Class Favorites
                     itmName = splitStrings(1).Trim
                 End If
                 ' The last dot splits segment 1 into namespace and type. For example,
-                ' "System.IO.File" gives "System.IO" and "File".
+                ' "System.IO.File" gives "System.IO" and "File"; with no dot the namespace is empty.
                 endPos = splitStrings(1).LastIndexOf(".")
-                itmSpace = splitStrings(1).Substring(0, endPos)
+                itmSpace = If(endPos > -1, splitStrings(1).Substring(0, endPos), String.Empty)
                 typename = splitStrings(1).Substring(endPos + 1, splitStrings(1).Length - (endPos + 1))
                 subItemsText = New String() {splitStrings(2).Trim, typename, itmSpace}
                 ' Sub-item order must match the columns: Method, Type, Namespace. The last segment
@@ -160,7 +160,7 @@ Public Class Favorites
 
     Private Sub SetFavoritesWindow()
         Dim s As Screen
-        If _appSettings.FavsWindow IsNot Nothing Then
+        If _appSettings IsNot Nothing AndAlso _appSettings.FavsWindow IsNot Nothing Then
             ' A value that fails to parse stops the restore. Values already applied stay, and the
             ' rest keep their designer defaults.
             Try
@@ -183,7 +183,7 @@ Public Class Favorites
     Private Sub SetFavoritesSorting()
         ' SortOrder None, Ascending and Descending are 0, 1 and 2, so only those values are
         ' restored.
-        If _appSettings.FavsSortColumn > -1 And (_appSettings.FavsSortDirection > -1 And _appSettings.FavsSortDirection < 3) Then
+        If _appSettings IsNot Nothing AndAlso _appSettings.FavsSortColumn > -1 And (_appSettings.FavsSortDirection > -1 And _appSettings.FavsSortDirection < 3) Then
             lsvFavs.Sorting = _appSettings.FavsSortDirection
             lsvFavs.ListViewItemSorter = New ListViewItemComparer(_appSettings.FavsSortColumn, lsvFavs.Sorting)
             lsvFavs.Sort()

@@ -56,7 +56,8 @@ Public Class NodeSearcher
 
         methodSig.Append(")")
 
-        Return methodSig.ToString + " " + CType(method, MethodInfo).ReturnType.ToString()
+        ' A constructor has no return type of its own and is given System.Void.
+        Return methodSig.ToString + " " + If(TypeOf method Is MethodInfo, CType(method, MethodInfo).ReturnType, GetType(System.Void)).ToString()
     End Function
 
     ''' <summary>
@@ -201,9 +202,9 @@ Public Class NodeSearcher
 
         If AssemblyNode IsNot Nothing Then
             ' A "dummynode" first child marks children that are not loaded yet. Selecting and
-            ' expanding the node fills them in, so the searches below can find them. FirstNode is
-            ' read directly, so the node must have a child.
-            If AssemblyNode.FirstNode.Text = "dummynode" Then
+            ' expanding the node fills them in, so the searches below can find them. A node with
+            ' no children has nothing to fill in.
+            If AssemblyNode.Nodes.Count > 0 AndAlso AssemblyNode.FirstNode.Text = "dummynode" Then
                 _tvAsmView.SelectedNode = AssemblyNode
                 _tvAsmView.SelectedNode.Expand()
             End If
@@ -234,7 +235,8 @@ Public Class NodeSearcher
             ob = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(1).Trim & "\" & typeAndAssemblyArray(0).Trim, False)
         End If
 
-        If IsNothing(ob) Then
+        ' An array whose own type is not found goes on to the base-type search below.
+        If IsNothing(ob) AndAlso Not objectToTest.GetType.IsArray Then
             Return False
         End If
 
@@ -273,7 +275,7 @@ Public Class NodeSearcher
         Dim typeAndAssemblyArray() As String = AqdAssembly.Split(New Char() {","c})
         Dim AssemblyNode As TreeNode = FindNodeFromTreeView(_tvAsmView, typeAndAssemblyArray(1).Trim, False)
         If Not IsNothing(AssemblyNode) Then
-            If AssemblyNode.FirstNode.Text = "dummynode" Then
+            If AssemblyNode.Nodes.Count > 0 AndAlso AssemblyNode.FirstNode.Text = "dummynode" Then
                 _tvAsmView.SelectedNode = AssemblyNode
                 _tvAsmView.SelectedNode.Expand()
             End If
@@ -311,11 +313,12 @@ Public Class NodeSearcher
         ' searchChildren False: the type must be a direct child of NamespaceNode.
         Dim ob As TreeNode = FindNodeFromNode(NamespaceNode, nodePath, False)
 
-        If IsNothing(ob) Then
+        ' An array type that is not found goes on to the base-type search below.
+        If IsNothing(ob) AndAlso Not objectToTest.IsArray Then
             Return False
         End If
 
-        If Not methodToTest Is Nothing Then
+        If Not methodToTest Is Nothing AndAlso Not IsNothing(ob) Then
             Dim MethodSig As String = GetNodeSignature(methodToTest)
             ' Members must be loaded before their text can be compared with the signature.
             If ob.FirstNode.Text = "dummynode" Then
@@ -344,7 +347,7 @@ Public Class NodeSearcher
         End If
 
         'last restort is to search for the base type and expand that one.  Must do this if we can't find the element...
-        If objectToTest.GetType.IsArray Then
+        If objectToTest.IsArray Then
             typeAndAssemblyArray = objectToTest.BaseType.AssemblyQualifiedName.Split(New Char() {","c})
             ob = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(1).Trim & "\" & typeAndAssemblyArray(0).Trim, False)
             If ob IsNot Nothing Then

@@ -40,9 +40,8 @@ Public Class ParmViewer
         displayParms.DisplayInternals = ClassMasterRuntime.DisplayInternals
         displayParms.SetObject(_parmToView, False)
         displayParms.DisplayDelete = False
-        ' _parmToView must not be Nothing here, since GetType is called on it. Save and the text
-        ' visualizer are shown only for strings.
-        Dim isString As Boolean = GetType(String).IsAssignableFrom(_parmToView.GetType)
+        ' Save and the text visualizer are shown only for strings; Nothing shows neither.
+        Dim isString As Boolean = _parmToView IsNot Nothing AndAlso GetType(String).IsAssignableFrom(_parmToView.GetType)
         displayParms.DisplaySave = isString
         displayParms.DisplayTextVisualizer = isString
 

@@ -258,6 +258,7 @@ Public Class TestInputDisplay
                 dr.returnObject = Nothing
                 dr.returnDescription = "Null"
         End Select
+        d.Dispose()
 
         Return dr
     End Function
@@ -577,6 +578,7 @@ Public Class TestInputDisplay
         _parmViewer.ShowDialog()
         _displayParameter = _parmViewer.EditedParm
         _parmViewer.Close()
+        _parmViewer.Dispose()
 
         ' Tag is set before Text here too, for the same TextChanged reason as in
         ' ProcessDialogResults.
@@ -640,11 +642,11 @@ Public Class TestInputDisplay
         closeBracket = _comboAction.SelectedItem.ToString.IndexOf(">")
 
         action = String.Empty
-        If openBracket > -1 And closeBracket > -1 Then
-            ' The length closeBracket - 1 is right only when "<" is at index 0, as in every
-            ' built-in item. For "<New>", open is 0 and close is 4, so Substring(1, 3) gives
-            ' "New".
-            action = _comboAction.SelectedItem.ToString.Substring(openBracket + 1, closeBracket - 1)
+        ' An earlier result is replayed below even when its text holds brackets, such as the
+        ' XML contents of a file.
+        If openBracket > -1 And closeBracket > -1 AndAlso Not _createdItems.Contains(_comboAction.SelectedItem.ToString) Then
+            ' For "<New>", open is 0 and close is 4, so Substring(1, 3) gives "New".
+            action = _comboAction.SelectedItem.ToString.Substring(openBracket + 1, closeBracket - openBracket - 1)
         Else
             action = String.Empty
         End If

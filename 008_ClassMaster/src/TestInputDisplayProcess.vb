@@ -151,7 +151,8 @@ Friend Class TestInputObjectType
                     _inputValid = True
                     Return ret
                 Catch ex As Exception
-                    ' On failure the user is told, and the function returns Nothing.
+                    ' On failure the user is told, the input is invalid and the function returns Nothing.
+                    _inputValid = False
                     MsgBox("Unable to convert object because of error: " & ex.Message)
                     Exit Select
                 End Try

@@ -392,7 +392,7 @@
             GetType(Xml.XmlElement).IsAssignableFrom(MethodInfo.ReturnType) Then
             _displayType = DisplayType.Xml
         ElseIf MethodInfo.ReturnType.IsValueType Or _
-            MethodInfo.ReturnType.IsAssignableFrom(GetType(String)) Then
+            GetType(String).IsAssignableFrom(MethodInfo.ReturnType) Then
             _displayType = DisplayType.Html
         Else
             _displayType = DisplayType.PropertyGrid

@@ -96,11 +96,12 @@ Friend Class TestScript
     _objMethod = objMethod
     _objConstr = objConstr
     _name = scriptName
+    ' One value for each type argument, then one for each parameter, as the lists below hold them.
     If Not _objConstr Is Nothing Then
-      ReDim _constrParams(_objConstr.GetParameters.GetUpperBound(0))
+      ReDim _constrParams(GetAllConstructorParameters.Count - 1)
     End If
     If Not _objMethod Is Nothing Then
-      ReDim _params(_objMethod.GetParameters.GetUpperBound(0))
+      ReDim _params(GetAllMethodParameters.Count - 1)
     End If
   End Sub
 
@@ -359,7 +360,8 @@ Friend Class TestScript
       With parmInfo
         .Name = parm.Name
         If parm.ParameterType.IsGenericParameter Then
-          .ParmType = constructedTypes(parm.ParameterType.GenericParameterPosition)
+          ' A parameter typed by the class's type parameter takes the class's argument.
+          .ParmType = If(parm.ParameterType.DeclaringMethod Is Nothing, objTest.GetGenericArguments, constructedTypes)(parm.ParameterType.GenericParameterPosition)
         Else
           .ParmType = parm.ParameterType
         End If

@@ -128,7 +128,7 @@ Friend Class TestScriptDisplay
                 ' When MethodParameters is Nothing or shorter than the parameter list, the
                 ' lookup throws and the row gets an empty string. SaveInputValues later stores
                 ' that as "" rather than Nothing, since only DBNull is mapped to Nothing.
-                row("Input") = IIf(IsNothing(_tstScript.MethodParameters(index)), Nothing, _tstScript.MethodParameters(index))
+                row("Input") = IIf(IsNothing(_tstScript.MethodParameters(index)), DBNull.Value, _tstScript.MethodParameters(index))
 
             Catch ex As Exception
                 'IGNORE
@@ -160,7 +160,7 @@ Friend Class TestScriptDisplay
             row("Name") = tP.Name
             row("Type") = tP.ParmType
             Try
-                row("Input") = _tstScript.ConstrParameters(index)
+                row("Input") = If(_tstScript.ConstrParameters(index), DBNull.Value)
             Catch
                 'IGNORE
                 row("Input") = ""
@@ -181,7 +181,7 @@ Friend Class TestScriptDisplay
         If Not returnValue Is Nothing Then
             dTable.Rows(dg.CurrentRow.Index)(2) = returnValue
         Else
-            dTable.Rows(dg.CurrentRow.Index)(2) = Nothing
+            dTable.Rows(dg.CurrentRow.Index)(2) = DBNull.Value
         End If
         dTable.AcceptChanges()
     End Sub
@@ -275,6 +275,7 @@ Friend Class TestScriptDisplay
                 If tInput.ShowDialog = Windows.Forms.DialogResult.OK Then
                     ProcessInputReturn(_dgConstructor, tInput.ReturnValue)
                 End If
+                tInput.Dispose()
                 Exit For
             End If
         Next

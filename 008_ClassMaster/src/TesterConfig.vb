@@ -96,6 +96,7 @@ Public Class TesterConfig
         root.ReplaceChild(testNode, root.SelectSingleNode("//testing"))
         appSettings.TestingAssemblies = assemblyDoc.InnerXml
         appSettings.Save()
+        Return True
     End Function
 
     Public Function RemoveAssembly(ByVal asm As String) As Boolean
@@ -112,9 +113,12 @@ Public Class TesterConfig
         Next
         Dim oldAsmsNode As XmlNode = root.SelectSingleNode("//testing/assemblies")
 
-        oldAsmsNode.RemoveChild(oldAsmNode)
+        If Not oldAsmNode Is Nothing Then
+            oldAsmsNode.RemoveChild(oldAsmNode)
+        End If
         appSettings.TestingAssemblies = assemblyDoc.InnerXml
         appSettings.Save()
+        Return True
     End Function
 
 End Class

@@ -309,8 +309,10 @@ Public Class TesterOptions
                     textBrush = System.Drawing.Brushes.Black
                 End If
 
-                e.Graphics.DrawRectangle(New Pen(c), rect)
-                e.Graphics.FillRectangle(New SolidBrush(c), rect)
+                Using p As New Pen(c), b As New SolidBrush(c)
+                    e.Graphics.DrawRectangle(p, rect)
+                    e.Graphics.FillRectangle(b, rect)
+                End Using
                 ' The rectangle within the inner rectangle is 1 larger.  Inflate() makes it so.
                 rect.Inflate(1, 1)
                 e.Graphics.DrawRectangle(System.Drawing.Pens.Black, rect)

@@ -41,6 +41,8 @@ Public Class XPathQuery
                 butXmlView.Enabled = True
             End If
         Catch ex As Exception
+            ' The source box shows the empty document that is left.
+            Me.txtSource.Text = String.Empty
             MessageBox.Show("Unable to load file as an Xml document.", "ClassMaster", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
@@ -58,23 +60,26 @@ Public Class XPathQuery
             Else
                 _returnObject = _doc.SelectNodes(Me.txtQuery.Text)
             End If
-            ' A query with no match leaves ReturnObject Nothing, yet Ok is still enabled.
+            ' A query with no match leaves ReturnObject Nothing, which clears the viewer and disables Ok.
             If Not IsNothing(_returnObject) Then
                 od.SetObject(_returnObject, "XmlVisualizer", True)
+            Else
+                od.SetObject(Nothing, "XmlVisualizer", True)
             End If
-            butOk.Enabled = True
+            butOk.Enabled = Not IsNothing(_returnObject)
         Catch ex As Exception
-            ' A query that fails clears the viewer but keeps the last successful result and the Ok
-            ' state.
+            ' A query that fails clears the viewer, the result and the Ok state.
             od.SetObject(Nothing, "XmlVisualizer", True)
+            _returnObject = Nothing
+            butOk.Enabled = False
         End Try
 
     End Sub
 
 
-    Private Sub txtQuery_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtQuery.KeyPress
-        ' KeyPress fires before the key reaches Text, so the first character typed into an empty
-        ' box leaves Go disabled.
+    Private Sub txtQuery_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtQuery.TextChanged
+        ' TextChanged follows each key once it has reached Text, so Go is enabled exactly while
+        ' there is a query.
         Me.butGo.Enabled = Me.txtQuery.Text.Length > 0
     End Sub
 

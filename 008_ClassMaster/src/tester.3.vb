@@ -256,13 +256,15 @@ Partial Public Class tester
             End If
 
             Dim win As New Screen
+            ' A minimized window sits off screen, so the bounds it will be restored to are saved.
+            Dim place As Rectangle = If(WindowState = FormWindowState.Minimized, RestoreBounds, Bounds)
             With win
                 .Name = "mainwindow"
                 ' Geometry is stored as strings and read back with Integer.Parse.
-                .Height = Height.ToString
-                .width = Width.ToString
-                .Xpos = Location.X.ToString
-                .Ypos = Location.Y.ToString
+                .Height = place.Height.ToString
+                .width = place.Width.ToString
+                .Xpos = place.X.ToString
+                .Ypos = place.Y.ToString
                 .Maximized = (WindowState = FormWindowState.Maximized)
                 .AssemblyViewWidth = tvAsmView.Width.ToString
             End With

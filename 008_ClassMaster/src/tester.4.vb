@@ -131,7 +131,8 @@ Partial Public Class tester
         ElseIf TypeImageList.IsField(targetNode.ImageKey) Then
             strMember = targType.GetTestField(nodeText).Signature
         End If
-        If targType.Interfaces.ContainsKey(nodeTypeName) AndAlso Not lookupName = nodeTypeName Then
+        ' The type's own interfaces are asked again, since a member node may have moved targType to the interface.
+        If LookupTestType(asmName, lookupName).Interfaces.ContainsKey(nodeTypeName) AndAlso Not lookupName = nodeTypeName Then
             strResult = strUrl.Replace("@!typeName", nodeTypeName)
         Else
             strResult = strUrl.Replace("@!typeName", lookupName)

@@ -63,6 +63,7 @@ Partial Public Class tester
                         upgMsi.Flush()
                     Catch ex As Exception
                         MessageBox.Show("Unable to create update msi.", "ClassMaster Updates", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Exit Sub
                     Finally
                         If Not IsNothing(upgMsi) Then
                             upgMsi.Close()
@@ -80,8 +81,10 @@ Partial Public Class tester
 
     Private Sub ctxTreeView_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ctxTreeView.Opening
         Dim tv As TreeView = CType(Me.ctxTreeView.SourceControl, TreeView)
-        Dim imgKey As String = tv.SelectedNode.ImageKey
-        If tv IsNot Nothing Then
+        ' A right-click on the tree's empty area leaves no node for the menu to act on.
+        e.Cancel = tv IsNot Nothing AndAlso tv.SelectedNode Is Nothing
+        If tv IsNot Nothing AndAlso Not e.Cancel Then
+            Dim imgKey As String = tv.SelectedNode.ImageKey
             Dim FavoriteEnabled As Boolean = Not (TypeImageList.IsAssembly(imgKey) Or TypeImageList.IsNameSpace(imgKey) Or TypeImageList.IsAssemblies(imgKey) Or TypeImageList.IsField(imgKey) Or TypeImageList.IsImplementedInterface(imgKey) Or TypeImageList.IsError(imgKey))
             Dim IsCollapseEnabled As Boolean = Not (TypeImageList.IsAssembly(imgKey) Or TypeImageList.IsAssemblies(imgKey) Or TypeImageList.IsNameSpace(imgKey) Or TypeImageList.IsError(imgKey))
             Dim IsAssemblyCollapseEnabled As Boolean = Not (TypeImageList.IsAssembly(imgKey) And Not tv.SelectedNode.IsExpanded Or TypeImageList.IsAssemblies(imgKey) Or TypeImageList.IsError(imgKey))
@@ -99,7 +102,7 @@ Partial Public Class tester
             ctxTreeView.Items("ctxMSDNSearch").Visible = IsCollapseEnabled
             ctxTreeView.Items("ctxGoogleSearch").Visible = IsCollapseEnabled
             ctxTreeView.Items("ctxAssemblySep").Visible = FavoriteEnabled Or IsAssemblyCollapseEnabled Or IsExecuteEnabled Or IsCollapseEnabled Or IsTypeCollapseEnabled
-            DirectCast(ctxTreeView.Items("ctxToggleFavorite"), ToolStripMenuItem).Checked = _favorites.ContainsKey(tvAsmView.SelectedNode.FullPath & "\" & tvAsmView.SelectedNode.ImageKey)
+            DirectCast(ctxTreeView.Items("ctxToggleFavorite"), ToolStripMenuItem).Checked = _favorites.ContainsKey(GetNormalizeFavoritePath(tvAsmView.SelectedNode))
         End If
     End Sub
 
@@ -199,12 +202,16 @@ Partial Public Class tester
                 asm = CType(tstAsms.Item(NodeSearcher.GetNodeAssemblyName(node)), TestAssy)
             End If
             If Not IsNothing(asm) Then
-                Dim typ As TestType = asm.Types.Item(NodeSearcher.GetNodeTypeName(node))
+                ' Assembly and namespace nodes name no type, so they have no namespace to take out.
+                Dim typ As TestType = Nothing
+                asm.Types.TryGetValue(NodeSearcher.GetNodeTypeName(node), typ)
                 If Not IsNothing(typ) Then
                     favorite = typ.GetTestType.Namespace
                 End If
                 Dim sb As StringBuilder = New StringBuilder(fav)
-                sb = sb.Replace(favorite & "\", Nothing, fav.IndexOf(favorite & "\"), favorite.Length + 1)
+                If Not String.IsNullOrEmpty(favorite) AndAlso fav.IndexOf(favorite & "\") > -1 Then
+                    sb = sb.Replace(favorite & "\", Nothing, fav.IndexOf(favorite & "\"), favorite.Length + 1)
+                End If
                 fav = sb.ToString
             End If
         End If

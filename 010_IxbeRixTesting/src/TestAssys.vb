@@ -98,12 +98,13 @@ Public Class TestAssys
                 ' Each file is loaded on its own, so one failure becomes an ErrorAssy entry
                 ' and the remaining files are still loaded.
                 Try
-                    ' The element's inner XML, trimmed, is taken as the assembly file path.
-                    Dim newAsm As New TestAssy(xmlAssemblyNodes.InnerXml.Trim)
+                    ' The element's text, trimmed, is taken as the assembly file path.
+                    Dim newAsm As New TestAssy(xmlAssemblyNodes.InnerText.Trim)
                     If Not newAsm Is Nothing Then _sl.Add((newAsm.Name), newAsm)
                 Catch ex As Exception
-                    newErr = New ErrorAssy(xmlAssemblyNodes.InnerXml.Trim, ex.Message.ToString)
-                    _sl.Add(newErr.Name, newErr)
+                    newErr = New ErrorAssy(xmlAssemblyNodes.InnerText.Trim, ex.Message.ToString)
+                    ' A name already listed, as when Load runs twice, keeps its first entry.
+                    If Not _sl.ContainsKey(newErr.Name) Then _sl.Add(newErr.Name, newErr)
                 End Try
             Next
         Catch ex As Exception

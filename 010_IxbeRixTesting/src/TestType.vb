@@ -73,10 +73,13 @@ Public Class TestType
         Dim iTyp As TestType
 
         ' Each interface becomes its own TestType, built with the same filters. GetInterfaces
-        ' also returns interfaces inherited from base types.
+        ' also returns interfaces inherited from base types. One built on the type's own type
+        ' parameters has no FullName to list it under and is left out.
         For Each iFace In inType.GetInterfaces()
-            iTyp = New TestType(iFace)
-            slInterfaces.Add(iFace.FullName, iTyp)
+            If Not IsNothing(iFace.FullName) Then
+                iTyp = New TestType(iFace)
+                slInterfaces.Add(iFace.FullName, iTyp)
+            End If
         Next
         Dim fld As FieldInfo
         ' Fields are keyed by plain name, and an entry whose Add throws is skipped.

@@ -47,9 +47,9 @@ Public Class ClipBoardForm
     Public Sub pgobjView_onDelete(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim objectTable As System.Data.DataTable
         objectTable = CType(dgObjects.DataSource, System.Data.DataTable)
-        If objectTable.Rows.Count > 0 Then
-            'Create a dataview based on the primary data table.
-            Dim objView As New System.Data.DataView(objectTable, Nothing, Nothing, DataViewRowState.Unchanged)
+        If objectTable.Rows.Count > 0 AndAlso Not IsNothing(dgObjects.CurrentRow) Then
+            'Create a dataview based on the primary data table, in the grid's sort order.
+            Dim objView As New System.Data.DataView(objectTable, Nothing, objectTable.DefaultView.Sort, DataViewRowState.Unchanged)
             objView(dgObjects.CurrentRow.Index).Delete()
             Me.dgObjects.DataSource = objectTable
             Me.pgObjView.Clear()
@@ -154,10 +154,12 @@ Public Class ClipBoardForm
 
         If Not IsNothing(dgObjects.DataSource) Then
             objectTable = CType(dgObjects.DataSource, System.Data.DataTable)
-            If objectTable.Rows.Count > 0 Then
-                'Create a dataview based on the primary data table.
-                Dim objView As New System.Data.DataView(objectTable, Nothing, Nothing, DataViewRowState.Unchanged)
-                If Not objView(dgObjects.CurrentRow.Index).Item(0).ToString = "System.Byte[]" Then
+            ' Rows marked Deleted still count, so with every row deleted there is no current row.
+            If objectTable.Rows.Count > 0 AndAlso Not IsNothing(dgObjects.CurrentRow) Then
+                'Create a dataview based on the primary data table, in the grid's sort order.
+                Dim objView As New System.Data.DataView(objectTable, Nothing, objectTable.DefaultView.Sort, DataViewRowState.Unchanged)
+                ' Column 1 holds the type name.
+                If Not objView(dgObjects.CurrentRow.Index).Item(1).ToString = "System.Byte[]" Then
 
                     pgObjView.SetObject(ObjectClipBoard.GetObject(objView(dgObjects.CurrentRow.Index).Item(0).ToString), True)
                     ' Set selected object and key

@@ -87,6 +87,10 @@ namespace ClassMaster.Tests
             Assert.Equal(new object[] { "apple", "pear" }, list.Items.Cast<object>().ToArray());
             list.SelectedIndex = 1;
             Assert.Equal("pear", changed);
+
+            _display.SetObject(new ArrayList { "fig", "kiwi" }, "ListVisualizer", true);
+            Shown<ListBox>().SelectedIndex = 1;
+            Assert.Equal("kiwi", changed);
         }
 
         [Fact]
@@ -99,6 +103,11 @@ namespace ClassMaster.Tests
 
             _display.SetObject(new Pair(1, 2), "TextVisualizer", true);
             Assert.Contains("<Left>1</Left>", Shown<TextBox>().Text);
+            // XmlSerializer refuses a dictionary: the box empties and the dictionary stays the object.
+            Dictionary<string, int> words = new Dictionary<string, int> { { "x", 1 } };
+            _display.SetObject(words, "TextVisualizer", true);
+            Assert.Equal("", Shown<TextBox>().Text);
+            Assert.Same(words, _display.SelectedObject);
 
             _display.SetObject(42, "HtmlVisualizer", true);
             Assert.Equal("42", Shown<TextBox>().Text);
@@ -127,6 +136,10 @@ namespace ClassMaster.Tests
         {
             Assert.Equal(new[] { "Calls", "Total" }, Names(WrapperFactory.BuildWrapperWithProperties(new Calculator(), true).Wrapper).OrderBy(n => n));
             Assert.Contains("_calls", Names(WrapperFactory.BuildWrapperWithProperties(new Calculator(), false).Wrapper));
+            Calculator calc = new Calculator();
+            object wrapper = WrapperFactory.BuildWrapperWithProperties(calc, true).Wrapper;
+            TypeDescriptor.GetProperties(wrapper)["Total"].SetValue(wrapper, 9);
+            Assert.Equal(9, calc.Total);
 
             object pair = WrapperFactory.BuildWrapperWithProperties(new Pair(3, 4), true).Wrapper;
             Assert.Equal(new[] { "Left", "Right" }, Names(pair).OrderBy(n => n));

@@ -46,6 +46,7 @@ namespace Sample.Math
         public T Content;
         public Box(T content) { Content = content; }
         public T Open() { return Content; }
+        public U Label<U>(T content, U label) { return label; }
     }
 
     internal class Internals { }

@@ -191,7 +191,14 @@ Public Class ExecuteTests
         Assert.Equal(CObj(Sample.Math.Options.Fast Or Sample.Math.Options.Loud), input.ReturnValue)
 
         input = New TestInputDisplay(New ParmInfo With {.Name = "t", .ParmType = GetType(Type)}, Nothing)
-        Dialogs.Drive(Sub() input.ShowDialog(), Typed("Sample.Math.Calculator"))
+        Dim refused As Boolean
+        Dialogs.Drive(Sub() input.ShowDialog(),
+                      Sub(f)
+                          Typed("No.Such.Type")(f)
+                          refused = f.DialogResult = DialogResult.None
+                          Typed("Sample.Math.Calculator")(f)
+                      End Sub)
+        Assert.True(refused)
         Assert.Same(GetType(Sample.Math.Calculator), input.ReturnValue)
     End Sub
 
@@ -227,6 +234,29 @@ Public Class ExecuteTests
         input = New TestInputDisplay(New ParmInfo With {.Name = "s", .ParmType = GetType(String)}, Nothing)
         Dialogs.Drive(Sub() input.ShowDialog(), Picked("<Get from file name...>"), Dialogs.ChooseFile(file))
         Assert.Equal(file, input.ReturnValue)
+
+        ' Contents picked earlier are picked again from the list, brackets and all.
+        IO.File.WriteAllText(file, "see <b>")
+        input = New TestInputDisplay(New ParmInfo With {.Name = "s", .ParmType = GetType(String)}, Nothing)
+        Dialogs.Drive(Sub() input.ShowDialog(),
+                      Sub(f)
+                          Pick(f, "<Get from contents of a file...>")
+                          Pick(f, "<Null>")
+                          Picked("see <b>")(f)
+                      End Sub,
+                      Dialogs.ChooseFile(file))
+        Assert.Equal("see <b>", input.ReturnValue)
+
+        Using viewer As New ParmViewer(Nothing)
+            Dialogs.Drive(Sub() viewer.ShowDialog(), Sub(f) f.Close())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MethodOfAGenericTypeTypesEachParameterByItsOwnTypeParameter()
+        TesterTests.SelectMember(_window, "Sample.Math.Box`1", "Label(T,U) U")
+        Dim types As String() = CType(_window.dgMethod.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Type"))).ToArray()
+        Assert.Equal(New String() {"System.Type", "T", "U"}, types)
     End Sub
 
     Private Sub WaitForSelection(ByVal text As String)
@@ -289,5 +319,25 @@ Public Class ExecuteTests
             Assert.Equal("<a><b>1</b><b>2</b></a>", query.txtSource.Text)
         End Using
         Assert.Contains("<b>2</b>", shown)
+
+        Dim okWithNoMatch As Boolean = True
+        Using query As New XPathQuery(GetType(Xml.XmlNode))
+            Dim typeQuery As Action(Of String) = Sub(text)
+                                                     query.txtQuery.Text = text
+                                                     GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(query.txtQuery, New Object() {New KeyPressEventArgs(text.Last())})
+                                                 End Sub
+            Dialogs.Drive(Sub() query.ShowDialog(),
+                          Sub(f)
+                              query.butBrowse.PerformClick()
+                              typeQuery("//b")
+                              query.butGo.PerformClick()
+                              typeQuery("//c")
+                              query.butGo.PerformClick()
+                              okWithNoMatch = query.butOk.Enabled
+                              query.butCancel.PerformClick()
+                          End Sub,
+                          Dialogs.ChooseFile(file))
+        End Using
+        Assert.False(okWithNoMatch)
     End Sub
 End Class

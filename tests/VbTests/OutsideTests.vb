@@ -35,18 +35,44 @@ Public Class OutsideTests
         _window = TesterTests.OpenWindow()
         Dim message As String = Nothing
         Using giveUp As New Timer With {.Interval = 10000}
-            Dialogs.Drive(Sub() _window.tsmiChkForUpdates.PerformClick(),
-                          Sub(f)
-                              ' The checking dialog closes itself once the check fails; a stuck one is closed here.
-                              AddHandler giveUp.Tick, Sub() f.Close()
-                              giveUp.Start()
-                          End Sub,
-                          Sub(f)
-                              message = Dialogs.Text(f)
-                              f.Close()
-                          End Sub)
+            ' The checking dialog closes itself once the check fails, at times before it is seen; a stuck one is closed here.
+            Dim answer As Action(Of Form) = Sub(f)
+                                                If TypeOf f Is UpdateCheck Then
+                                                    AddHandler giveUp.Tick, Sub() f.Close()
+                                                    giveUp.Start()
+                                                Else
+                                                    message = Dialogs.Text(f)
+                                                    f.Close()
+                                                End If
+                                            End Sub
+            Dialogs.Drive(Sub() _window.tsmiChkForUpdates.PerformClick(), answer, answer)
         End Using
         Assert.Contains("Error checking for ClassMaster updates", message)
+    End Sub
+
+    <Fact>
+    Public Sub UpdateThatCannotBeWrittenIsNotStarted()
+        _window = TesterTests.OpenWindow()
+        ' A folder in the installer's place makes writing it fail.
+        Dim installer As String = IO.Path.Combine(IO.Path.GetTempPath(), "ClassMaster20.msi")
+        IO.Directory.CreateDirectory(installer)
+        Dim messages As New List(Of String)
+        ' The update dialogs close themselves; each message box is answered Yes where it asks.
+        Dim answer As Action(Of Form) = Sub(f)
+                                            If TypeOf f Is UpdateCheck Then Return
+                                            messages.Add(Dialogs.Text(f))
+                                            Dim yes As Button = ObjectDisplayTests.All(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                                            If yes Is Nothing Then f.Close() Else yes.PerformClick()
+                                        End Sub
+        Try
+            Using New UpdateServiceStandIn(GetType(tester).Assembly.GetName().Version.ToString(), "9.0.0.0")
+                Dialogs.Drive(Sub() _window.tsmiChkForUpdates.PerformClick(), answer, answer, answer, answer, answer)
+            End Using
+        Finally
+            IO.Directory.Delete(installer)
+        End Try
+        Assert.Contains(messages, Function(m) m.Contains("Unable to create update msi."))
+        Assert.DoesNotContain(messages, Function(m) m.Contains("will now close"))
     End Sub
 
     <Fact>

@@ -80,6 +80,33 @@ Public Class ScriptAndOptionsTests
     End Sub
 
     <Fact>
+    Public Sub ScriptOfGenericMembersHoldsAValueForEachTypeArgumentToo()
+        Dim echo As Reflection.MethodInfo = GetType(Sample.Math.Calculator).GetMethod("Echo")
+        Dim script As New TestScript(GetType(Sample.Math.Calculator), echo, Nothing, "echo")
+        Assert.Equal(New Object() {Nothing}, script.GetNonGenericMethodParamValues().ToArray())
+        Dim box As Type = GetType(Sample.Math.Box(Of ))
+        script = New TestScript(box, Nothing, box.GetConstructors()(0), "box")
+        Assert.Equal(New Object() {Nothing}, script.GetNonGenericConstructorParamValues().ToArray())
+        Assert.Equal("New(T) System.Void", NodeSearcher.GetNodeSignature(box.GetConstructors()(0)))
+    End Sub
+
+    <Fact>
+    Public Sub FavoriteOfATypeWithoutANamespaceIsListed()
+        tester._appSettings.Favorites = New String() {"TestTarget\Loose\Run() System.Void\method"}
+        tester._appSettings.Save()
+        Grouped(False)
+        Dim columns As String() = Nothing
+        Dialogs.Drive(Sub() _window.tsbFavorites.PerformClick(),
+                      Sub(f)
+                          columns = Dialogs.Find(Of ListView)(f, "lsvFavs").Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text).ToArray()
+                          f.Close()
+                      End Sub)
+        Assert.Equal(New String() {"Run() System.Void", "Loose", ""}, columns)
+        tester._appSettings.Favorites = Nothing
+        tester._appSettings.Save()
+    End Sub
+
+    <Fact>
     Public Sub FavoriteIsNormalisedSavedAndFoundAgain()
         tester._appSettings.Favorites = Nothing
         Grouped(True)
@@ -145,11 +172,24 @@ Public Class ScriptAndOptionsTests
     End Sub
 
     <Fact>
+    Public Sub ContextMenuOpensOnlyOnANode()
+        Grouped(False)
+        _window.tvAsmView.SelectedNode = Nothing
+        ' The message a right-click sends, here over the tree with no node selected.
+        Dim at As Point = _window.tvAsmView.PointToScreen(New Point(5, 5))
+        Dim rightClick As Message = Message.Create(_window.tvAsmView.Handle, &H7B, _window.tvAsmView.Handle, New IntPtr(at.Y << 16 Or at.X))
+        GetType(TreeView).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(_window.tvAsmView, New Object() {rightClick})
+        Assert.False(_window.ctxTreeView.Visible)
+    End Sub
+
+    <Fact>
     Public Sub ContextMenuRemovesAnAssembly()
         _window = TesterTests.OpenWindow(TypeServicesTests.TargetPath, GetType(Xunit.FactAttribute).Assembly.Location)
         _window.tvAsmView.SelectedNode = _window.tvAsmView.Nodes("xunit.core")
         _window.ctxRemoveAssembly.PerformClick()
         Assert.Equal(New String() {"Assemblies", "TestTarget"}, _window.tvAsmView.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+        Assert.Equal(1, TesterTests.Runtime(Of IConfigurationService)().GetAssembliesAsTable().Rows.Count)
+        Call New TesterConfig().RemoveAssembly("not listed")
         Assert.Equal(1, TesterTests.Runtime(Of IConfigurationService)().GetAssembliesAsTable().Rows.Count)
     End Sub
 End Class

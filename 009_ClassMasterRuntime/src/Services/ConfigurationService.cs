@@ -359,7 +359,7 @@ namespace ClassMaster.Runtime.Services
 
                         if (xModelNode != null && xModelNode.Attributes.GetNamedItem("type") != null)
                         {
-                            if (xModelNode.Attributes.GetNamedItem("type").Value.ToString().ToUpper() == "SINGLE")
+                            if (xModelNode.Attributes.GetNamedItem("type").Value.ToString().ToUpperInvariant() == "SINGLE")
                                 singleModelOn = true;
                         }
                     }
