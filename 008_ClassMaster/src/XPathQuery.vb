@@ -61,11 +61,7 @@ Public Class XPathQuery
                 _returnObject = _doc.SelectNodes(Me.txtQuery.Text)
             End If
             ' A query with no match leaves ReturnObject Nothing, which clears the viewer and disables Ok.
-            If Not IsNothing(_returnObject) Then
-                od.SetObject(_returnObject, "XmlVisualizer", True)
-            Else
-                od.SetObject(Nothing, "XmlVisualizer", True)
-            End If
+            od.SetObject(_returnObject, "XmlVisualizer", True)
             butOk.Enabled = Not IsNothing(_returnObject)
         Catch ex As Exception
             ' A query that fails clears the viewer, the result and the Ok state.

@@ -116,10 +116,12 @@ Partial Public Class tester
 
         Dim targType As TestType
         targType = LookupTestType(asmName, lookupName)
+        ' Decided before a member node moves targType to the interface.
+        Dim underInterface As Boolean = targType.Interfaces.ContainsKey(nodeTypeName) AndAlso Not lookupName = nodeTypeName
         If TypeImageList.IsMethod(targetNode.ImageKey) Or TypeImageList.IsProperty(targetNode.ImageKey) Then
             ' The member is resolved against the interface's TestType, because the node text names
             ' a member declared on that interface.
-            If targType.Interfaces.ContainsKey(nodeTypeName) AndAlso Not lookupName = nodeTypeName Then
+            If underInterface Then
                 targType = targType.Interfaces(nodeTypeName)
             End If
             Dim methodName As String = targType.GetTestMethod(nodeText).Method.Name
@@ -131,8 +133,7 @@ Partial Public Class tester
         ElseIf TypeImageList.IsField(targetNode.ImageKey) Then
             strMember = targType.GetTestField(nodeText).Signature
         End If
-        ' The type's own interfaces are asked again, since a member node may have moved targType to the interface.
-        If LookupTestType(asmName, lookupName).Interfaces.ContainsKey(nodeTypeName) AndAlso Not lookupName = nodeTypeName Then
+        If underInterface Then
             strResult = strUrl.Replace("@!typeName", nodeTypeName)
         Else
             strResult = strUrl.Replace("@!typeName", lookupName)

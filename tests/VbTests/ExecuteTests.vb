@@ -297,6 +297,12 @@ Public Class ExecuteTests
         Assert.Same(IxbeRix.ClipBoard.ObjectClipBoard.GetObject(key), _window.displayResults.SelectedObject)
     End Sub
 
+    ''' <summary>Types a query as the keyboard does: the text, then the key press of its last character.</summary>
+    Private Shared Sub TypeQuery(ByVal query As XPathQuery, ByVal text As String)
+        query.txtQuery.Text = text
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(query.txtQuery, New Object() {New KeyPressEventArgs(text.Last())})
+    End Sub
+
     <Fact>
     Public Sub XPathQueryLoadsAFileQueriesItAndViewsTheXml()
         Dim file As String = IO.Path.GetTempFileName()
@@ -307,8 +313,7 @@ Public Class ExecuteTests
                           Sub(f)
                               query.butBrowse.PerformClick()
                               query.butXmlView.PerformClick()
-                              query.txtQuery.Text = "//b"
-                              GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(query.txtQuery, New Object() {New KeyPressEventArgs("b"c)})
+                              TypeQuery(query, "//b")
                               query.butGo.PerformClick()
                               shown = Controls(query.od).OfType(Of TextBox)().Single(Function(t) t.Visible).Text
                               query.butOk.PerformClick()
@@ -322,16 +327,12 @@ Public Class ExecuteTests
 
         Dim okWithNoMatch As Boolean = True
         Using query As New XPathQuery(GetType(Xml.XmlNode))
-            Dim typeQuery As Action(Of String) = Sub(text)
-                                                     query.txtQuery.Text = text
-                                                     GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(query.txtQuery, New Object() {New KeyPressEventArgs(text.Last())})
-                                                 End Sub
             Dialogs.Drive(Sub() query.ShowDialog(),
                           Sub(f)
                               query.butBrowse.PerformClick()
-                              typeQuery("//b")
+                              TypeQuery(query, "//b")
                               query.butGo.PerformClick()
-                              typeQuery("//c")
+                              TypeQuery(query, "//c")
                               query.butGo.PerformClick()
                               okWithNoMatch = query.butOk.Enabled
                               query.butCancel.PerformClick()
