@@ -49,7 +49,6 @@ namespace IxbeRix.Controls
 		void Render()
 		{
 			object     eval       = null;
-			string     exceptMsg  = String.Empty;
 
 			try
 			{
@@ -93,9 +92,8 @@ namespace IxbeRix.Controls
 					_dgvDisplay.BringToFront();
 				}
 			}
-			catch (Exception exp)
+			catch (Exception)
 			{
-				exceptMsg = exp.Message;
 			}
 		}
 
@@ -108,7 +106,7 @@ namespace IxbeRix.Controls
 
 			viewColumn.ImageLayout = DataGridViewImageCellLayout.NotSet;
 			viewColumn.Image =
-				(Image)new Bitmap(Assembly.GetExecutingAssembly().GetManifestResourceStream("IxbeRix.Controls.ObjectDisplay.Graphics.GridElipseButton.bmp"));
+				new Bitmap(Assembly.GetExecutingAssembly().GetManifestResourceStream("IxbeRix.Controls.ObjectDisplay.Graphics.GridElipseButton.bmp"));
 			
 			viewColumn.Frozen = true;
 			viewColumn.SortMode = DataGridViewColumnSortMode.NotSortable;

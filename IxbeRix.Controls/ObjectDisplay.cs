@@ -40,7 +40,7 @@ namespace IxbeRix.Controls
 
 		#region EVENTS
 
-		public event ClipboardClickEventHander ClipboardClick;
+		public event ClipboardClickEventHandler ClipboardClick;
 		public event GotoClickEventHandler GotoClick;
 		public event EventHandler DeleteClick;
 		public event ListItemChangedEventHandler ListItemChanged;

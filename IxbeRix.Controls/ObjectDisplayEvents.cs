@@ -7,7 +7,7 @@ namespace IxbeRix.Controls
 	public delegate void ListItemChangedEventHandler(object sender, GotoRequestEventArgs e);
 	public delegate void DisplayItemEventHandler(object sender, GotoRequestEventArgs e);
 	public delegate void GotoClickEventHandler(object sender, GotoRequestEventArgs e);
-	public delegate void ClipboardClickEventHander(object sender, EventArgs e);
+	public delegate void ClipboardClickEventHandler(object sender, EventArgs e);
 
 	/// <summary>
 	/// The object a visualizer is to show, and whether it may be edited.

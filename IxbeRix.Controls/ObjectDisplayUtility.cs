@@ -34,7 +34,6 @@ namespace IxbeRix.Controls
 			switch (res.ToUpper())
 			{
 				case "NEW":
-					rets = null;
 					rets = editType.GetConstructors();
 
 					if (rets != null)
@@ -63,11 +62,7 @@ namespace IxbeRix.Controls
 					if (clip != null)
 					{
 						returnObject = clip.GetFromClipboard();
-
-						if (returnObject != null)
-							return true;
-						else
-							return false;
+						return returnObject != null;
 					}
 					errMessage = "Clipboard service unavailable.";
 					return false;

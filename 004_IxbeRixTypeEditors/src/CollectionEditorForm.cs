@@ -195,7 +195,7 @@ namespace IxbeRix.TypeEditors
 			this.objectDisplayCollection.Size = new System.Drawing.Size(385, 331);
 			this.objectDisplayCollection.TabIndex = 0;
 			this.objectDisplayCollection.Load += new System.EventHandler(this.objectDisplayCollection_Load);
-			this.objectDisplayCollection.ClipboardClick += new IxbeRix.Controls.ClipboardClickEventHander(this.objectDisplayCollection_ClipboardClick);
+			this.objectDisplayCollection.ClipboardClick += new IxbeRix.Controls.ClipboardClickEventHandler(this.objectDisplayCollection_ClipboardClick);
 			this.objectDisplayCollection.GotoClick += new IxbeRix.Controls.GotoClickEventHandler(this.objectDisplayCollection_GotoClick);
 			// 
 			// itemspc
@@ -267,7 +267,7 @@ namespace IxbeRix.TypeEditors
 			this.objectDisplayItem.Name = "objectDisplayItem";
 			this.objectDisplayItem.Size = new System.Drawing.Size(407, 331);
 			this.objectDisplayItem.TabIndex = 0;
-			this.objectDisplayItem.ClipboardClick += new IxbeRix.Controls.ClipboardClickEventHander(this.objectDisplayItem_ClipboardClick);
+			this.objectDisplayItem.ClipboardClick += new IxbeRix.Controls.ClipboardClickEventHandler(this.objectDisplayItem_ClipboardClick);
 			this.objectDisplayItem.GotoClick += new IxbeRix.Controls.GotoClickEventHandler(this.objectDisplayItem_GotoClick);
 			// 
 			// CollectionEditorForm
