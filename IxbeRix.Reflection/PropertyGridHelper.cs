@@ -53,11 +53,9 @@ namespace IxbeRix.Reflection {
                 toolStrip.Items.Add(closeAll);
 
 
-                addImage = t.GetMethod("AddImage", BindingFlags.NonPublic | BindingFlags.Instance);
                 args = new object[] { clipboardBmp };
                 imageIndex = (int)addImage.Invoke(pg, args);
 
-                addPushButton = t.GetMethod("CreatePushButton", BindingFlags.NonPublic | BindingFlags.Instance);
                 args = new object[] { "Save object to clipboard", imageIndex, clipboardhandler };
                 
                 addToClipboard = (ToolStripButton)addPushButton.Invoke(pg, args);
@@ -83,8 +81,8 @@ namespace IxbeRix.Reflection {
             object obj = null;
             // The toolbar's container control is taken to be the property grid itself; any other
             // container makes this cast throw.
-            PropertyGrid pg = (PropertyGrid)(object)((ToolStripButton)sender).GetCurrentParent().GetContainerControl();
-            object selectedObject = typeof(PropertyGrid).GetProperty("SelectedObject", BindingFlags.Public | BindingFlags.Instance).GetValue(pg, null);
+            PropertyGrid pg = (PropertyGrid)((ToolStripButton)sender).GetCurrentParent().GetContainerControl();
+            object selectedObject = pg.SelectedObject;
             if (selectedObject != null) {
                 // A selected object with a wrappedInstance field is a wrapper, so the wrapped
                 // object is saved, not the wrapper.

@@ -179,7 +179,7 @@ namespace IxbeRix.Reflection {
 			ILGenerator cg = getMethodBuilder.GetILGenerator();
 
 			cg.Emit(OpCodes.Ldarg_0);
-			cg.Emit(OpCodes.Ldfld, (FieldInfo) instanceField);
+			cg.Emit(OpCodes.Ldfld, instanceField);
 			cg.Emit(OpCodes.Callvirt, instanceField.FieldType.GetMethod("GetType"));
 			cg.Emit(OpCodes.Ldstr, fi.Name);
 			// Ldc_I4_S takes a signed byte operand. Public|NonPublic|Static|Instance is 60, which
@@ -193,7 +193,7 @@ namespace IxbeRix.Reflection {
 				new Type[] {typeof(string),
 						   typeof(BindingFlags)} ));
 			cg.Emit(OpCodes.Ldarg_0);
-			cg.Emit(OpCodes.Ldfld, (FieldInfo) instanceField);
+			cg.Emit(OpCodes.Ldfld, instanceField);
 
 			cg.EmitCall(OpCodes.Callvirt, typeof(FieldInfo).GetMethod("GetValue", 
 				new Type [] { typeof(object) }),
@@ -222,7 +222,7 @@ namespace IxbeRix.Reflection {
 			ILGenerator il = setMethodBuilder.GetILGenerator();
 
 			il.Emit(OpCodes.Ldarg_0);
-			il.Emit(OpCodes.Ldfld, (FieldInfo) instanceField);
+			il.Emit(OpCodes.Ldfld, instanceField);
 			il.Emit(OpCodes.Callvirt, instanceField.FieldType.GetMethod("GetType"));
 			il.Emit(OpCodes.Ldstr, fi.Name);
 			il.Emit(OpCodes.Ldc_I4_S, (int) (BindingFlags.Public
@@ -234,7 +234,7 @@ namespace IxbeRix.Reflection {
 				new Type[] {typeof(string),
 						   typeof(BindingFlags)} ));
 			il.Emit(OpCodes.Ldarg_0);
-			il.Emit(OpCodes.Ldfld, (FieldInfo) instanceField);
+			il.Emit(OpCodes.Ldfld, instanceField);
 
 			il.Emit(OpCodes.Ldarg_1);
 			// FieldInfo.SetValue takes object, so value types must be boxed before the call.
@@ -288,7 +288,7 @@ namespace IxbeRix.Reflection {
 			ILGenerator cg = getMethodBuilder.GetILGenerator();
 
 			cg.Emit(OpCodes.Ldarg_0);
-			cg.Emit(OpCodes.Ldfld, (FieldInfo) instanceField);
+			cg.Emit(OpCodes.Ldfld, instanceField);
 			cg.Emit(OpCodes.Callvirt, instanceField.FieldType.GetMethod("GetType"));
 			cg.Emit(OpCodes.Ldstr, propertyInfo.Name);
 			cg.Emit(OpCodes.Ldc_I4_S, (int) (BindingFlags.Public
@@ -300,7 +300,7 @@ namespace IxbeRix.Reflection {
 				new Type[] {typeof(string),
 						   typeof(BindingFlags)} ));
 			cg.Emit(OpCodes.Ldarg_0);
-			cg.Emit(OpCodes.Ldfld, (FieldInfo) instanceField);
+			cg.Emit(OpCodes.Ldfld, instanceField);
 			// The null argument is the index array. Indexed properties were skipped earlier, so no
 			// index is ever needed.
 			cg.Emit(OpCodes.Ldnull);
@@ -329,7 +329,7 @@ namespace IxbeRix.Reflection {
 			ILGenerator il = setMethodBuilder.GetILGenerator();
 
 			il.Emit(OpCodes.Ldarg_0);
-			il.Emit(OpCodes.Ldfld, (FieldInfo) instanceField);
+			il.Emit(OpCodes.Ldfld, instanceField);
 			il.Emit(OpCodes.Callvirt, instanceField.FieldType.GetMethod("GetType"));
 			il.Emit(OpCodes.Ldstr, propertyInfo.Name);
 			il.Emit(OpCodes.Ldc_I4_S, (int) (BindingFlags.Public
@@ -341,7 +341,7 @@ namespace IxbeRix.Reflection {
 				new Type [] {typeof(string),
 						   typeof(BindingFlags)} ));
 			il.Emit(OpCodes.Ldarg_0);
-			il.Emit(OpCodes.Ldfld, (FieldInfo) instanceField);
+			il.Emit(OpCodes.Ldfld, instanceField);
 
 			il.Emit(OpCodes.Ldarg_1);
 			// PropertyInfo.SetValue takes object, so value types must be boxed before the call.
@@ -524,7 +524,7 @@ namespace IxbeRix.Reflection {
 			il.Emit(OpCodes.Ldarg_0); 
 			il.Emit(OpCodes.Ldarg_1); 
 
-			il.Emit(OpCodes.Stfld, (FieldInfo) instanceField);
+			il.Emit(OpCodes.Stfld, instanceField);
 			il.Emit(OpCodes.Ret);
 		}
 
@@ -533,7 +533,7 @@ namespace IxbeRix.Reflection {
 			AssemblyName assemblyName = new AssemblyName();
 			assemblyName.Name = "ElviNiaWrappers";
 
-			PropertyTemplate pb = null;
+			PropertyTemplate template = null;
 
 			try {
 				// Unlike the reference-type path, every call defines a new dynamic assembly. That
@@ -562,18 +562,18 @@ namespace IxbeRix.Reflection {
 					// only for fields that pass, and HydrateWrapper silently skips the rest.
 					if ((publicOnly && fi.IsPublic) | !publicOnly) {
 
-						pb = new PropertyTemplate();
-						pb.LinkedTypeBuilder = builder;
-						pb.Name = fi.Name;
-						pb.PropertyType = fi.FieldType;
-						pb.CanRead = true;
+						template = new PropertyTemplate();
+						template.LinkedTypeBuilder = builder;
+						template.Name = fi.Name;
+						template.PropertyType = fi.FieldType;
+						template.CanRead = true;
 						// Field snapshots are read-only because the wrapper holds a copy, and
 						// writes would never reach the original value.
-						pb.CanWrite = false;
+						template.CanWrite = false;
 						object [] atts = new object [] {
 														   new System.ComponentModel.DescriptionAttribute((fi.IsPublic? "Public " : "Internal or Private ") + " field. " + fi.FieldType.ToString())};
-						pb.CustomAttributes = atts;
-						BuildValueTypeProperty(pb);
+						template.CustomAttributes = atts;
+						BuildValueTypeProperty(template);
 					}
 				}
 
@@ -588,16 +588,16 @@ namespace IxbeRix.Reflection {
 					if (pi.GetIndexParameters() != null 
 						&& pi.GetIndexParameters().Length > 0) continue;
 
-					pb = new PropertyTemplate();
-					pb.LinkedTypeBuilder = builder;
-					pb.Name = pi.Name;
-					pb.PropertyType = pi.PropertyType;
+					template = new PropertyTemplate();
+					template.LinkedTypeBuilder = builder;
+					template.Name = pi.Name;
+					template.PropertyType = pi.PropertyType;
 					// When publicOnly is set, CanRead and CanWrite need a public getter and setter;
 					// otherwise any accessor will do. Any write reaches only the snapshot field.
-					pb.CanRead = (publicOnly)? (pi.GetGetMethod() != null) : pi.CanRead;
-					pb.CanWrite = (publicOnly)? (pi.GetSetMethod() != null) : pi.CanWrite;
-					pb.CustomAttributes = pi.GetCustomAttributes(true);
-					BuildValueTypeProperty(pb);
+					template.CanRead = (publicOnly)? (pi.GetGetMethod() != null) : pi.CanRead;
+					template.CanWrite = (publicOnly)? (pi.GetSetMethod() != null) : pi.CanWrite;
+					template.CustomAttributes = pi.GetCustomAttributes(true);
+					BuildValueTypeProperty(template);
 				}
 
 				return builder.CreateType();
@@ -638,7 +638,7 @@ namespace IxbeRix.Reflection {
 			ILGenerator il = getMethodBuilder.GetILGenerator();
 
 			il.Emit(OpCodes.Ldarg_0);
-			il.Emit(OpCodes.Ldfld, (FieldInfo) fb);
+			il.Emit(OpCodes.Ldfld, fb);
 			il.Emit(OpCodes.Ret);
 
 			pb.SetGetMethod(getMethodBuilder);
@@ -656,7 +656,7 @@ namespace IxbeRix.Reflection {
 
 			il.Emit(OpCodes.Ldarg_0);
 			il.Emit(OpCodes.Ldarg_1);
-			il.Emit(OpCodes.Stfld, (FieldInfo) fb);
+			il.Emit(OpCodes.Stfld, fb);
 			il.Emit(OpCodes.Ret);
 
 			pb.SetSetMethod(setMethodBuilder);
