@@ -20,7 +20,7 @@ namespace ClassMaster.Services
         private string _width;
         private string _height;
         private bool _maximized;
-        private string _assViewWidth;
+        private string _assemblyViewWidth;
 
         /// <summary>
         /// Attribute names come from property names, so renaming a property stops saved settings
@@ -109,11 +109,11 @@ namespace ClassMaster.Services
         {
             get 
             {
-                return _assViewWidth; 
+                return _assemblyViewWidth; 
             }
             set
             {
-                this._assViewWidth = value;
+                this._assemblyViewWidth = value;
             }
         }
     }
