@@ -424,8 +424,7 @@ namespace IxbeRix.TypeEditors
 			// Closes every open editor, this one included, before the goto request goes out.
 			_editorService.CloseAllOpenEditors();
 			// Targets the whole collection; the event's own argument is not used.
-			GotoRequestEventArgs ge = new GotoRequestEventArgs(_viewObject);
-			Notification.SendGotoRequest(ge);
+			Notification.SendGotoRequest(new GotoRequestEventArgs(_viewObject));
 		}
 
 		/// <summary>
@@ -436,8 +435,7 @@ namespace IxbeRix.TypeEditors
 			_editorService.CloseAllOpenEditors();
 			// Targets the entry cached from the last list selection, which is null if none was
 			// picked.
-			GotoRequestEventArgs ge = new GotoRequestEventArgs(_itemViewObject);
-			Notification.SendGotoRequest(ge);
+			Notification.SendGotoRequest(new GotoRequestEventArgs(_itemViewObject));
 		}
 
 		private void btnCancel_Click(object sender, EventArgs e)
