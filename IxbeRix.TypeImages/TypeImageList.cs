@@ -127,9 +127,7 @@ namespace IxbeRix.TypeImages
 					ImageKeys.MethodProtected, ImageKeys.MethodPrivate,ImageKeys.MethodStatic,
 					ImageKeys.MethodProtectedStatic, ImageKeys.MethodPrivateStatic,
 					ImageKeys.MethodInternalStatic};
-			// One line search.
-			if (Array.IndexOf(imagesNames, keyName) > -1) return true;
-			return false;
+			return Array.IndexOf(imagesNames, keyName) > -1;
 		}
 		public static bool IsProperty(string keyName)
 		{
@@ -137,10 +135,7 @@ namespace IxbeRix.TypeImages
 					ImageKeys.PropertyProtected, ImageKeys.PropertyPrivate,ImageKeys.PropertyStatic,
 					ImageKeys.PropertyInternalStatic, ImageKeys.PropertyPrivateStatic,
 					ImageKeys.PropertyProtectedStatic};
-
-			// One line search.
-			if (Array.IndexOf(imagesNames, keyName) > -1) return true;
-			return false;
+			return Array.IndexOf(imagesNames, keyName) > -1;
 		}
 		/// <summary>
 		/// Only the three type keys are listed; abstract keys are recognised by IsAbstract, not
@@ -150,10 +145,7 @@ namespace IxbeRix.TypeImages
 		{
 			string[] imagesNames = {ImageKeys.Type, ImageKeys.TypeInternal,
 					ImageKeys.TypePrivate};
-
-			// One line search.
-			if (Array.IndexOf(imagesNames, keyName) > -1) return true;
-			return false;
+			return Array.IndexOf(imagesNames, keyName) > -1;
 		}
 		public static bool IsAbstract(string keyName)
 		{
@@ -162,39 +154,27 @@ namespace IxbeRix.TypeImages
 					ImageKeys.AbstractProtected,ImageKeys.AbstractStatic,
 					ImageKeys.AbstractInternalStatic, ImageKeys.AbstractPrivateStatic,
 					ImageKeys.AbstractProtectedStatic};
-
-			// One line search.
-			if (Array.IndexOf(imagesNames, keyName) > -1) return true;
-			return false;
+			return Array.IndexOf(imagesNames, keyName) > -1;
 		}
 		public static bool IsNameSpace(string keyName)
 		{
 			string[] imagesNames = {ImageKeys.Namespace};
-
-			// One line search.
-			if (Array.IndexOf(imagesNames, keyName) > -1) return true;
-			return false;
+			return Array.IndexOf(imagesNames, keyName) > -1;
 		}
 		public static bool IsAssembly(string keyName)
 		{
 			string[] imagesNames = {ImageKeys.Assembly};
-			// One line search.
-			if (Array.IndexOf(imagesNames, keyName) > -1) return true;
-			return false;
+			return Array.IndexOf(imagesNames, keyName) > -1;
 		}
 		public static bool IsAssemblies(string keyName)
 		{
 			string[] imagesNames = {ImageKeys.Assemblies};
-			// One line search.
-			if (Array.IndexOf(imagesNames, keyName) > -1) return true;
-			return false;
+			return Array.IndexOf(imagesNames, keyName) > -1;
 		}
 		public static bool IsError(string keyName)
 		{
 			string[] imagesNames = {ImageKeys.Error};
-			// One line search.
-			if (Array.IndexOf(imagesNames, keyName) > -1) return true;
-			return false;
+			return Array.IndexOf(imagesNames, keyName) > -1;
 		}
 		public static bool IsField(string keyName)
 		{
@@ -202,18 +182,12 @@ namespace IxbeRix.TypeImages
 					ImageKeys.FieldProtected, ImageKeys.FieldPrivate, ImageKeys.FieldStatic,
 					ImageKeys.FieldInternalStatic, ImageKeys.FieldPrivateStatic,
 					ImageKeys.FieldProtectedStatic};
-
-			// One line search.
-			if (Array.IndexOf(imagesNames, keyName) > -1) return true;
-			return false;
+			return Array.IndexOf(imagesNames, keyName) > -1;
 		}
 		public static bool IsImplementedInterface(string keyName)
 		{
 			string[] imagesNames = {ImageKeys.ImplementedInterfaces};
-
-			// One line search.
-			if (Array.IndexOf(imagesNames, keyName) > -1) return true;
-			return false;
+			return Array.IndexOf(imagesNames, keyName) > -1;
 		}
     }
 }
