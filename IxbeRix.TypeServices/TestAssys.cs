@@ -96,13 +96,11 @@ namespace IxbeRix.TypeServices
 							// Only the constructor runs here, so load failures do not surface
 							// until Types or Namespaces is read.
 							ta = new TestAssy(asm);
-
-							if (ta != null)
-								this._assemblies.Add(ta.Name, ta);
+							this._assemblies.Add(ta.Name, ta);
 						}
 						catch (Exception ex)
 						{
-							ea = new ErrorAssy(asm, ex.Message.ToString());
+							ea = new ErrorAssy(asm, ex.Message);
 							// A second entry with the same name throws from Add inside the catch,
 							// and that is not caught.
 							_assemblies.Add(ea.Name, ea);

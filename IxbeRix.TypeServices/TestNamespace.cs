@@ -1,10 +1,12 @@
 using System.Collections.Generic;
 using System.Reflection;
+using ClassMaster.Runtime;
+
 namespace IxbeRix.TypeServices
 {
 	public class TestNamespace : ITypeContainer
 	{
-		private string _imageKey = "namespace";
+		private string _imageKey = ImageKeys.Namespace;
 		private string _signature = string.Empty;
 		private SortedList<string, TestType> _types = null;
 		private string _namespace = string.Empty;

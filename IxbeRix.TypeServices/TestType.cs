@@ -30,7 +30,7 @@ namespace IxbeRix.TypeServices
             BuildInterfaces();
             BuildFields();
         }
-             #region public.section
+        #region public.section
 
         public string Name
         {
@@ -221,7 +221,7 @@ namespace IxbeRix.TypeServices
             parms = method.GetParameters();
 
             // get params
-            foreach (ParameterInfo p in method.GetParameters())
+            foreach (ParameterInfo p in parms)
             {
                 sb.Append(p.ParameterType);
 
@@ -271,7 +271,7 @@ namespace IxbeRix.TypeServices
             get { return _loadError; }
         }
 
-        #region IInfoAssy Members
+        #region IInfoAssembly Members
 
         public string CodeLocation
         {

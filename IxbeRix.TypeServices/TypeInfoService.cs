@@ -29,7 +29,7 @@ namespace IxbeRix.TypeServices
 			}
 
 		}
-		#region ITypeInfo Members
+		#region ITypeInfoService Members
 
 		/// <summary>
 		/// Returns an empty string when nothing has loaded yet; this method never triggers a load.
