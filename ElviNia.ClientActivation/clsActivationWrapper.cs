@@ -51,7 +51,7 @@ namespace ElviNia.ClientActivation
             }
         }
 
-        // NOTE: The following recervedure is required by the Windows Form Designer
+        // NOTE: The following procedure is required by the Windows Form Designer
         // It can be modified using the Windows Form Designer.  
         // Do not modify it using the code editor.
         [System.Diagnostics.DebuggerStepThrough()]
