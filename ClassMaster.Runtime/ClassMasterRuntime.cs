@@ -34,17 +34,15 @@ namespace ClassMaster.Runtime
             DisplayInternals = cs.GetDisplayInternals();
             SingleThread = cs.GetThreadModel();
 
-            Assembly typeInfoService = null;
             // Load or CreateInstance failures here throw out of the static constructor and leave
             // the type unusable for the rest of the process.
-            typeInfoService = Assembly.Load("RalvoBex, Version=1.0.0.0, Culture=neutral");
+            Assembly typeInfoService = Assembly.Load("RalvoBex, Version=1.0.0.0, Culture=neutral");
             // CreateInstance returns null when the type is not found, and Add then stores null, so
             // GetService hands back null for that key.
             object classLoaderObject = typeInfoService.CreateInstance("IxbeRix.TypeServices.TypeInfoService");
             _services.Add(typeof(ITypeInfoService), classLoaderObject);
 
-            Assembly clipboardService = null;
-            clipboardService = Assembly.Load("ZenleVex, Version=1.0.0.0, Culture=neutral");
+            Assembly clipboardService = Assembly.Load("ZenleVex, Version=1.0.0.0, Culture=neutral");
             object clipboardServiceObject = clipboardService.CreateInstance("IxbeRix.ClipBoard.ClipboardService");
             _services.Add(typeof(IClipboardService), clipboardServiceObject);
 
@@ -63,7 +61,7 @@ namespace ClassMaster.Runtime
             set { _singleThread = value; }
         }
 
-        public static bool SaveOutPutToClipboard
+        public static bool SaveOutputToClipboard
         {
             get { return _saveOutputToClipboard; }
             set { _saveOutputToClipboard = value; }

@@ -54,8 +54,7 @@ namespace ClassMaster.Runtime.Services
                 }
             }
 
-            if (dtAssemblies != null)
-                dtAssemblies.DefaultView.Sort = "Assembly";
+            dtAssemblies.DefaultView.Sort = "Assembly";
 
             return dtAssemblies;
         }
@@ -88,9 +87,6 @@ namespace ClassMaster.Runtime.Services
                 xElement = xConfig.DocumentElement;
 
                 xTestNode = xConfig.SelectSingleNode("//testing");
-
-                //Get empty node
-                xAssemblyNode = xConfig.CreateNode(XmlNodeType.Element, "assembly", string.Empty);
 
                 // A shallow clone keeps the element and its attributes but drops every old
                 // assembly child, so the new list holds only the table rows.
@@ -174,7 +170,7 @@ namespace ClassMaster.Runtime.Services
         /// </summary>
         bool IConfigurationService.SaveAssemblyScope(bool publicOnly)
         {
-            XmlNode xElement, xThreadNode, xAssemblyScopeOld, xAssemblyScopeNew;
+            XmlNode xElement, xTestNode, xAssemblyScopeOld, xAssemblyScopeNew;
             XmlDocument xConfig = new XmlDocument();
             UserSettings settings = null;
             ClassMasterRuntime cmRuntime = new ClassMasterRuntime();
@@ -193,7 +189,7 @@ namespace ClassMaster.Runtime.Services
                     xConfig.LoadXml("<?xml version=\"1.0\" encoding=\"UTF-8\"?><elvinia><testing><assemblies/></testing></elvinia>");
 
                 xElement = xConfig.DocumentElement;
-                xThreadNode = xConfig.SelectSingleNode("//testing");
+                xTestNode = xConfig.SelectSingleNode("//testing");
                 xAssemblyScopeOld = xConfig.SelectSingleNode("//assemblyScope");
 
                 xAssemblyScopeNew = xConfig.CreateNode(XmlNodeType.Element, "assemblyScope", string.Empty);
@@ -208,11 +204,11 @@ namespace ClassMaster.Runtime.Services
                 // Replacing keeps a single assemblyScope element, since the reader takes only the
                 // first match.
                 if (xAssemblyScopeOld != null)
-                    xThreadNode.ReplaceChild(xAssemblyScopeNew, xAssemblyScopeOld);
+                    xTestNode.ReplaceChild(xAssemblyScopeNew, xAssemblyScopeOld);
                 else
-                    xThreadNode.AppendChild(xAssemblyScopeNew);
+                    xTestNode.AppendChild(xAssemblyScopeNew);
 
-                xElement.ReplaceChild(xThreadNode, xElement.SelectSingleNode("//testing"));
+                xElement.ReplaceChild(xTestNode, xElement.SelectSingleNode("//testing"));
 
                 settings.TestingAssemblies = xConfig.InnerXml;
 
@@ -235,7 +231,7 @@ namespace ClassMaster.Runtime.Services
         /// </summary>
         bool IConfigurationService.SaveThreadModel(bool singleOnly)
         {
-            XmlNode xElement, xThreadNode, xThreadModelOld, xThreadModelNew;
+            XmlNode xElement, xTestNode, xThreadModelOld, xThreadModelNew;
             XmlDocument xConfig = new XmlDocument();
             UserSettings settings = null;
             ClassMasterRuntime cmRuntime = new ClassMasterRuntime();
@@ -254,7 +250,7 @@ namespace ClassMaster.Runtime.Services
                     xConfig.LoadXml("<?xml version=\"1.0\" encoding=\"UTF-8\"?><elvinia><testing><assemblies/></testing></elvinia>");
 
                 xElement = xConfig.DocumentElement;
-                xThreadNode = xConfig.SelectSingleNode("//testing");
+                xTestNode = xConfig.SelectSingleNode("//testing");
                 xThreadModelOld = xConfig.SelectSingleNode("//threadModel");
 
                 xThreadModelNew = xConfig.CreateNode(XmlNodeType.Element, "threadModel", string.Empty);
@@ -267,11 +263,11 @@ namespace ClassMaster.Runtime.Services
                     xThreadModelNew.Attributes.Append(xAttr).Value = "separate";
 
                 if (xThreadModelOld != null)
-                    xThreadNode.ReplaceChild(xThreadModelNew, xThreadModelOld);
+                    xTestNode.ReplaceChild(xThreadModelNew, xThreadModelOld);
                 else
-                    xThreadNode.AppendChild(xThreadModelNew);
+                    xTestNode.AppendChild(xThreadModelNew);
 
-                xElement.ReplaceChild(xThreadNode, xElement.SelectSingleNode("//testing"));
+                xElement.ReplaceChild(xTestNode, xElement.SelectSingleNode("//testing"));
 
                 settings.TestingAssemblies = xConfig.InnerXml;
 
@@ -292,7 +288,7 @@ namespace ClassMaster.Runtime.Services
         /// </summary>
         bool IConfigurationService.GetDisplayInternals()
         {
-            XmlNode xNode, xAssemblyScopeNode;
+            XmlNode xAssemblyScopeNode;
             XmlDocument xConfig = new XmlDocument();
             UserSettings settings = null;
             bool internalsOn = true;
@@ -309,13 +305,11 @@ namespace ClassMaster.Runtime.Services
                     {
                         xConfig.LoadXml(settings.TestingAssemblies);
 
-                        xNode = xConfig.SelectSingleNode("//testing");
-
                         xAssemblyScopeNode = xConfig.SelectSingleNode("//assemblyScope");
 
                         if (xAssemblyScopeNode != null && xAssemblyScopeNode.Attributes.GetNamedItem("publicOnly") != null)
                         {
-                            if (xAssemblyScopeNode.Attributes.GetNamedItem("publicOnly").Value.ToString().ToUpper() == "TRUE")
+                            if (xAssemblyScopeNode.Attributes.GetNamedItem("publicOnly").Value.ToUpper() == "TRUE")
                                 internalsOn = false;
                             else
                                 internalsOn = true;
@@ -334,7 +328,7 @@ namespace ClassMaster.Runtime.Services
         /// </summary>
         bool IConfigurationService.GetThreadModel()
         {
-            XmlNode xNode, xModelNode;
+            XmlNode xModelNode;
             XmlDocument xConfig = new XmlDocument();
             UserSettings settings = null;
             bool singleModelOn = false;
@@ -353,13 +347,11 @@ namespace ClassMaster.Runtime.Services
                     {
                         xConfig.LoadXml(settings.TestingAssemblies);
 
-                        xNode = xConfig.SelectSingleNode("//testing");
-
                         xModelNode = xConfig.SelectSingleNode("//threadModel");
 
                         if (xModelNode != null && xModelNode.Attributes.GetNamedItem("type") != null)
                         {
-                            if (xModelNode.Attributes.GetNamedItem("type").Value.ToString().ToUpperInvariant() == "SINGLE")
+                            if (xModelNode.Attributes.GetNamedItem("type").Value.ToUpperInvariant() == "SINGLE")
                                 singleModelOn = true;
                         }
                     }

@@ -1,4 +1,3 @@
-using System.Configuration;
 using ClassMaster.Services;
 
 namespace ClassMaster.Runtime.Services
@@ -22,12 +21,10 @@ namespace ClassMaster.Runtime.Services
                 _userSettings = new ClassMaster.Services.UserSettings();
                 if (_userSettings.FirstStart)
                 {
-                    ApplicationSettingsBase settings = _userSettings;
-
-                    settings.Upgrade();
+                    _userSettings.Upgrade();
                     _userSettings.FirstStart = false;
-                    settings.Save();
-                    settings.Reload();
+                    _userSettings.Save();
+                    _userSettings.Reload();
                 }
             }
 
