@@ -40,9 +40,9 @@ Public Class ObjectClipBoard
         ' loop thru the array list and see if this object is already here
 
         Dim de As DictionaryEntry
-        Dim enume As IDictionaryEnumerator = ClipObjects.GetEnumerator
-        Do While enume.MoveNext
-            de = enume.Current
+        Dim enumerator As IDictionaryEnumerator = ClipObjects.GetEnumerator
+        Do While enumerator.MoveNext
+            de = enumerator.Current
 
             If thisObject.Equals(de.Value) Then
                 Return True
