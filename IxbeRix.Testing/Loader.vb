@@ -27,7 +27,7 @@ Public Class Loader
         Try
             rdr = New StreamReader((msLoadLocation + "\" + sourceLocation))
 
-            Return rdr.ReadToEnd().ToString
+            Return rdr.ReadToEnd()
 
         Finally
             If rdr IsNot Nothing Then rdr.Close()

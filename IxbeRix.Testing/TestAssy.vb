@@ -55,7 +55,7 @@ Public Class TestAssy
                     ' Only the first type with a given full name is kept, and its nested types
                     ' are walked only then.
                     If Not slTypes.ContainsKey(AsmType.FullName) Then
-                        slTypes.Add(AsmType.FullName.ToString, newTyp)
+                        slTypes.Add(AsmType.FullName, newTyp)
                         LoadNestedTypes(AsmType)
                     End If
                 End If
@@ -87,7 +87,7 @@ Public Class TestAssy
     ''' like a TypeFilter delegate. A non-match returns False by default.
     ''' </summary>
     Function FilterTypeByName(ByVal m As Type, ByVal filterCriteria As Object) As Boolean
-        If CBool(m.Name.ToString().ToUpper().Contains(filterCriteria.ToString().ToUpper())) Then Return True
+        If m.Name.ToUpper().Contains(filterCriteria.ToString().ToUpper()) Then Return True
     End Function
 #End Region
 

@@ -43,8 +43,8 @@ Public Class TestAssys
 #Region "GAC Subs and Functions"
 
     Public Shared Sub LoadGacLists()
-        Fusion.ReadCache(gacList, UInteger.Parse(2))
-        Fusion.ReadCache(ngenList, UInteger.Parse(1))
+        Fusion.ReadCache(gacList, 2UI)
+        Fusion.ReadCache(ngenList, 1UI)
     End Sub
     ''' <summary>
     ''' Compares names without regard to case against both lists read by LoadGacLists. It
@@ -69,7 +69,7 @@ Public Class TestAssys
     Private Sub GetTestingAssemblies()
         Dim newErr As ErrorAssy
         ' Retrieve a array of assembly nodes
-        Dim xmlAssemblyNodes As XmlNode
+        Dim xmlAssemblyNode As XmlNode
         Dim xmlAsmList As XmlNodeList
         Dim xmldoc As New XmlDocument
         Try
@@ -83,7 +83,7 @@ Public Class TestAssys
             If Not nd Is Nothing Then
                 If Not nd.Attributes.GetNamedItem("publicOnly") Is Nothing Then
                     ' Any value other than "true", in any letter case, turns publicOnly off.
-                    If nd.Attributes.GetNamedItem("publicOnly").Value.ToString.ToUpper = "TRUE" Then
+                    If nd.Attributes.GetNamedItem("publicOnly").Value.ToUpper = "TRUE" Then
                         publicOnly = True
                     Else
                         publicOnly = False
@@ -94,21 +94,20 @@ Public Class TestAssys
             End If
 
             ' Loop through each node
-            For Each xmlAssemblyNodes In xmlAsmList
+            For Each xmlAssemblyNode In xmlAsmList
                 ' Each file is loaded on its own, so one failure becomes an ErrorAssy entry
                 ' and the remaining files are still loaded.
                 Try
                     ' The element's text, trimmed, is taken as the assembly file path.
-                    Dim newAsm As New TestAssy(xmlAssemblyNodes.InnerText.Trim)
-                    If Not newAsm Is Nothing Then _sl.Add((newAsm.Name), newAsm)
+                    Dim newAsm As New TestAssy(xmlAssemblyNode.InnerText.Trim)
+                    _sl.Add(newAsm.Name, newAsm)
                 Catch ex As Exception
-                    newErr = New ErrorAssy(xmlAssemblyNodes.InnerText.Trim, ex.Message.ToString)
+                    newErr = New ErrorAssy(xmlAssemblyNode.InnerText.Trim, ex.Message)
                     ' A name already listed, as when Load runs twice, keeps its first entry.
                     If Not _sl.ContainsKey(newErr.Name) Then _sl.Add(newErr.Name, newErr)
                 End Try
             Next
         Catch ex As Exception
-        Finally
         End Try
 
     End Sub

@@ -26,21 +26,21 @@ Public Class TestType
     Public Sub New(ByVal inType As Type)
         _type = inType
         typeName = inType.FullName
-        Dim comm As ConstructorInfo
+        Dim constructor As ConstructorInfo
         Dim newDoAdd As Boolean
         ' Only instance constructors declared on this type are read, public and non-public.
         ' publicOnly then drops the non-public ones.
-        For Each comm In inType.GetConstructors(BindingFlags.DeclaredOnly Or BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
+        For Each constructor In inType.GetConstructors(BindingFlags.DeclaredOnly Or BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
             Try
                 If TestAssys.publicOnly Then
-                    newDoAdd = comm.IsPublic And comm.MemberType = MemberTypes.Constructor
+                    newDoAdd = constructor.IsPublic And constructor.MemberType = MemberTypes.Constructor
                 Else
-                    newDoAdd = comm.MemberType = MemberTypes.Constructor
+                    newDoAdd = constructor.MemberType = MemberTypes.Constructor
                 End If
                 ' The key comes from BuildSignature, for example
                 ' "Widget(System.Int32,System.String)". An entry whose Add throws is skipped,
                 ' so the other constructors are still listed.
-                If newDoAdd Then slConstructors.Add(BuildSignature(comm), comm)
+                If newDoAdd Then slConstructors.Add(BuildSignature(constructor), constructor)
             Catch ex As Exception
             End Try
         Next
@@ -63,7 +63,7 @@ Public Class TestType
                     ' "Add(System.Int32,System.Int32) System.Int32". A repeated key keeps the
                     ' first method found.
                     Dim iStr As String = BuildSignature(mthd) + " " + mthd.ReturnType.ToString
-                    If Not slMethods.ContainsKey(iStr) Then slMethods.Add(BuildSignature(mthd) + " " + mthd.ReturnType.ToString, mthd)
+                    If Not slMethods.ContainsKey(iStr) Then slMethods.Add(iStr, mthd)
                 Catch ex As Exception
                 End Try
             End If
@@ -90,13 +90,7 @@ Public Class TestType
                 Else
                     doAdd = True
                 End If
-                If doAdd Then
-                    If fld.IsStatic Then
-                        slFields.Add(fld.Name, fld)
-                    Else
-                        slFields.Add(fld.Name, fld)
-                    End If
-                End If
+                If doAdd Then slFields.Add(fld.Name, fld)
             Catch ex As Exception
             End Try
         Next
@@ -128,7 +122,7 @@ Public Class TestType
         Get
             ' Only the sorted keys are exposed. Pass one back to GetTestMember to get the
             ' method.
-            Return CType(slMethods.Keys, ICollection)
+            Return slMethods.Keys
         End Get
     End Property
 
@@ -139,7 +133,7 @@ Public Class TestType
     ''' <returns>ICollection of fields</returns>
     Public ReadOnly Property Fields() As ICollection
         Get
-            Return CType(slFields.Keys, ICollection)
+            Return slFields.Keys
         End Get
     End Property
 
@@ -150,7 +144,7 @@ Public Class TestType
     ''' <returns>ICollection of constructors</returns>
     Public ReadOnly Property Constructors() As ICollection
         Get
-            Return CType(slConstructors.Keys, ICollection)
+            Return slConstructors.Keys
         End Get
     End Property
 
@@ -211,10 +205,9 @@ Public Class TestType
     ''' </summary>
     Private Function BuildSignature(ByVal method As MethodBase) As String
         Dim mstr As New StringBuilder
-        Dim paramCount As ParameterInfo
+        Dim parameter As ParameterInfo
         ' Get all parameters (both type and name)
         Dim parameterInfoArray As ParameterInfo() = method.GetParameters()
-        mstr = New StringBuilder
 
         If method.MemberType = MemberTypes.Constructor Then
             mstr.Append(method.DeclaringType.Name + "(")
@@ -223,12 +216,12 @@ Public Class TestType
         End If
 
         ' Loop through the parameters and create the method signature string
-        For Each paramCount In parameterInfoArray
-            mstr.Append(paramCount.ParameterType)
-            If paramCount.Position <> parameterInfoArray.Length - 1 Then
+        For Each parameter In parameterInfoArray
+            mstr.Append(parameter.ParameterType)
+            If parameter.Position <> parameterInfoArray.Length - 1 Then
                 mstr.Append(",")
             End If
-        Next paramCount
+        Next parameter
         mstr.Append(")")
 
         ' Return signature
