@@ -10,22 +10,17 @@ Imports System.Runtime.InteropServices
 Partial Public Class tester
     Inherits System.Windows.Forms.Form
 
-#Region " Member Data "
-
-#End Region 'Member Data
-
 #Region " Private Methods "
     ''' <summary>
     ''' 0 opens the contents, 1 the index and 2 the search pane; any other value shows no help.
     ''' </summary>
     Private Sub DisplayHelp(ByVal pane As Integer)
-        Dim helpMode As System.Windows.Forms.HelpNavigator = New HelpNavigator
         Select Case pane
-            Case 0
+            Case HelpSearchType.Contents
                 System.Windows.Forms.Help.ShowHelp(Me, "classmaster.chm", System.Windows.Forms.HelpNavigator.TableOfContents)
-            Case 1
+            Case HelpSearchType.Index
                 System.Windows.Forms.Help.ShowHelp(Me, "classmaster.chm", System.Windows.Forms.HelpNavigator.Index, String.Empty)
-            Case 2
+            Case HelpSearchType.Keyword
                 System.Windows.Forms.Help.ShowHelp(Me, "classmaster.chm", System.Windows.Forms.HelpNavigator.Find, String.Empty)
         End Select
     End Sub
@@ -33,7 +28,7 @@ Partial Public Class tester
     Private Sub DisplayObject()
         ' The assembly name is the CodeBase file name without its extension, e.g. a CodeBase
         ' ending in "Widgets.dll" gives "Widgets".
-        Dim asmName As String = Path.GetFileNameWithoutExtension(_tp.TestObject.GetType().Assembly.CodeBase.ToString())
+        Dim asmName As String = Path.GetFileNameWithoutExtension(_tp.TestObject.GetType().Assembly.CodeBase)
         Me.LoadConstructors(asmName, _tp.TestObject.GetType().FullName)
         Me.displayResults.EnableAllButtons(False)
         'We need to make sure that the object is not set to nothing.  This happens when passing an
@@ -42,7 +37,7 @@ Partial Public Class tester
         If Not IsNothing(_tp.Output) Then
             displayResults.SetObject(_tp.Output, "PropertyGridVisualizer", True)
         End If
-        statusStrip.Items("ssObject").Text = _tp.TestObject.GetType().FullName.ToString()
+        statusStrip.Items("ssObject").Text = _tp.TestObject.GetType().FullName
     End Sub
 
     Private Sub DisplayMSDNHelp()
@@ -53,7 +48,6 @@ Partial Public Class tester
         Dim asmName As String
         Dim lookupName As String
 
-        Dim members As String() = Nothing
         Dim targetNode As TreeNode = tvAsmView.SelectedNode
         Dim strPath As String = GetNormalizeFavoritePath(targetNode)
         ' Path segments split on backslashes: with "Asm\Ns.Widget\IFoo\Run", asmName is "Asm",
@@ -75,9 +69,9 @@ Partial Public Class tester
             ' Length > 4 test keeps Substring from running on names shorter than four characters
             ' and leaves a bare "get_" unchanged.
             If ((methodName.Length > 4) AndAlso (methodName.Substring(0, 4) = "get_" Or methodName.Substring(0, 4) = "set_")) Then
-                strMember = (targType.GetTestMethod(nodeText).Method.Name).Remove(0, 4)
+                strMember = methodName.Remove(0, 4)
             Else
-                strMember = targType.GetTestMethod(nodeText).Method.Name
+                strMember = methodName
             End If
 
             Dim searchString As String = lookupName + "." + strMember
@@ -105,7 +99,6 @@ Partial Public Class tester
         Dim strUrl As String = "http://www.google.com/search?q=@!typeName!@methodName"
         Dim strResult As String = String.Empty
         Dim strMember As String = String.Empty
-        Dim members As String() = Nothing
         Dim targetNode As TreeNode = tvAsmView.SelectedNode
         Dim strPath As String = GetNormalizeFavoritePath(targetNode)
         Dim parts As String() = strPath.Split("\"c)
@@ -126,9 +119,9 @@ Partial Public Class tester
             End If
             Dim methodName As String = targType.GetTestMethod(nodeText).Method.Name
             If ((methodName.Length > 4) AndAlso (methodName.Substring(0, 4) = "get_" Or methodName.Substring(0, 4) = "set_")) Then
-                strMember = (targType.GetTestMethod(nodeText).Method.Name).Remove(0, 4)
+                strMember = methodName.Remove(0, 4)
             Else
-                strMember = targType.GetTestMethod(nodeText).Method.Name
+                strMember = methodName
             End If
         ElseIf TypeImageList.IsField(targetNode.ImageKey) Then
             strMember = targType.GetTestField(nodeText).Signature
@@ -200,10 +193,10 @@ Partial Public Class tester
                 If Not IsNothing(Me.dgMethod.DataSource) Then
                     ' Late-bound call: whatever is bound as DataSource must expose a public Clear
                     ' method, or this throws at run time.
-                    CType(Me.dgMethod.DataSource, Object).Clear()
+                    Me.dgMethod.DataSource.Clear()
                 End If
                 If Not IsNothing(Me.dgConstructor.DataSource) Then
-                    CType(Me.dgConstructor.DataSource, Object).Clear()
+                    Me.dgConstructor.DataSource.Clear()
                 End If
                 cmbConstructors.Items.Clear()
                 Me._tsd.Constructor = Nothing
@@ -225,7 +218,7 @@ Partial Public Class tester
             ' empty method name here indicates virtual constructor
             Me._tp.Output = Me._tp.TestObject
             displayResults.SetObject(Me._tp.Output, "PropertyGridVisualizer", True)
-            Me.lblDisplay.Text = "Results -- " + Me._tp.Output.GetType().Name.ToString()
+            Me.lblDisplay.Text = "Results -- " + Me._tp.Output.GetType().Name
         End If
         Me.tsbExecute.Enabled = True
         If methodName.Length = 0 Then
@@ -240,10 +233,10 @@ Partial Public Class tester
     ''' </summary>
     Private Sub ClearAll()
         If Not IsNothing(Me.dgMethod.DataSource) Then
-            CType(Me.dgMethod.DataSource, Object).Clear()
+            Me.dgMethod.DataSource.Clear()
         End If
         If Not IsNothing(Me.dgConstructor.DataSource) Then
-            CType(Me.dgConstructor.DataSource, Object).Clear()
+            Me.dgConstructor.DataSource.Clear()
         End If
         Me._tsd.Constructor = Nothing
         CleanUpLastTestObjects()
@@ -320,7 +313,7 @@ Partial Public Class tester
     ''' only here.
     ''' </summary>
     Private Sub BackgroundExecutor_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _backgroundExecutor.RunWorkerCompleted
-        'Guarenteed on the main UI thread
+        'Guaranteed on the main UI thread
         'Check for errors
         'Display outputs
         StopDisplayBusy()
@@ -434,7 +427,7 @@ Partial Public Class tester
                 If Me._tp.Output Is Nothing Then
                     Me.lblDisplay.Text = "Results -- None"
                 Else
-                    Me.lblDisplay.Text = "Results -- " + Me._tp.Output.GetType().Name.ToString()
+                    Me.lblDisplay.Text = "Results -- " + Me._tp.Output.GetType().Name
 
                 End If
 
@@ -650,10 +643,10 @@ Partial Public Class tester
         options.Dispose()
     End Sub
     Private Sub tsmiContents_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiContents.Click
-        DisplayHelp(0)
+        DisplayHelp(HelpSearchType.Contents)
     End Sub
     Private Sub tsmiIndex_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiIndex.Click
-        DisplayHelp(1)
+        DisplayHelp(HelpSearchType.Index)
     End Sub
     'Main Menu Strip actions end
 #End Region 'Event Handlers

@@ -2,7 +2,7 @@ Imports System.Diagnostics
 Imports System.IO
 Imports System.Text
 Imports System.Windows.Forms
-Imports IxbeRix.Services
+Imports ClassMaster.Services
 Imports IxbeRix.TypeImages
 Imports IxbeRix.TypeServices
 Imports IxbeRix.Utilities
@@ -193,24 +193,23 @@ Partial Public Class tester
 
     Private Function GetNormalizeFavoritePath(ByVal node As TreeNode) As String
         Dim fav As String = node.FullPath & "\" & node.ImageKey
-        Dim favorite As String = String.Empty
-        Dim ns As String = String.Empty
+        Dim typeNamespace As String = String.Empty
         Dim asm As TestAssy = Nothing
         If _appSettings.GroupByNamespace Then
             Dim asmName As String = NodeSearcher.GetNodeAssemblyName(node)
             If tstAsms.ContainsKey(asmName) Then
-                asm = CType(tstAsms.Item(NodeSearcher.GetNodeAssemblyName(node)), TestAssy)
+                asm = CType(tstAsms.Item(asmName), TestAssy)
             End If
             If Not IsNothing(asm) Then
                 ' Assembly and namespace nodes name no type, so they have no namespace to take out.
                 Dim typ As TestType = Nothing
                 asm.Types.TryGetValue(NodeSearcher.GetNodeTypeName(node), typ)
                 If Not IsNothing(typ) Then
-                    favorite = typ.GetTestType.Namespace
+                    typeNamespace = typ.GetTestType.Namespace
                 End If
                 Dim sb As StringBuilder = New StringBuilder(fav)
-                If Not String.IsNullOrEmpty(favorite) AndAlso fav.IndexOf(favorite & "\") > -1 Then
-                    sb = sb.Replace(favorite & "\", Nothing, fav.IndexOf(favorite & "\"), favorite.Length + 1)
+                If Not String.IsNullOrEmpty(typeNamespace) AndAlso fav.IndexOf(typeNamespace & "\") > -1 Then
+                    sb = sb.Replace(typeNamespace & "\", Nothing, fav.IndexOf(typeNamespace & "\"), typeNamespace.Length + 1)
                 End If
                 fav = sb.ToString
             End If
@@ -227,8 +226,8 @@ Partial Public Class tester
                 asmName = splitFav(0)
                 typeName = splitFav(1)
                 Dim assy As TestAssy = CType(tstAsms.Item(asmName), TestAssy)
-                Dim Type As TestType = assy.Types.Item(typeName)
-                ns = Type.GetTestType.Namespace
+                Dim testType As TestType = assy.Types.Item(typeName)
+                ns = testType.GetTestType.Namespace
             End If
         End If
         Return ns

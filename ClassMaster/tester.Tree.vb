@@ -3,7 +3,7 @@ Imports ClassMaster.Runtime
 Imports ClassMaster.Services
 Imports IxbeRix.TypeImages
 Imports IxbeRix.TypeServices
-Imports IxbeRix.Windows.CDControls
+Imports IxbeRix.Controls
 
 
 Partial Public Class tester
@@ -19,13 +19,13 @@ Partial Public Class tester
 
         ' Load the treeview font
         Dim ic As New Drawing.Text.InstalledFontCollection
-        Dim fFontA As FontFamily
+        Dim family As FontFamily
         Try
-            For Each fFontA In ic.Families
+            For Each family In ic.Families
                 ' This is an exact, case-sensitive name match. If no installed family matches, the
                 ' tree keeps its current font.
-                If fFontA.Name = _appSettings.FontName Then
-                    Dim f As New Font(fFontA, CSng(_appSettings.FontSize), FontStyle.Regular)
+                If family.Name = _appSettings.FontName Then
+                    Dim f As New Font(family, CSng(_appSettings.FontSize), FontStyle.Regular)
                     tvAsmView.Font = f
                     Exit For
                 End If
@@ -80,8 +80,6 @@ Partial Public Class tester
     End Sub
 
     Public Sub LoadAssemblies()
-        Dim userSettings As New UserAppSettings
-
         Dim nsub As Integer = 0
 
         Dim rt As New Runtime.ClassMasterRuntime
@@ -101,16 +99,16 @@ Partial Public Class tester
             End With
         End If
 
-        For Each tsty As IInfoAssembly In tstAsms
+        For Each infoAssembly As IInfoAssembly In tstAsms
             Dim setNode As TreeNode
-            Dim errorRow As ErrorAssy
-            Dim asyRow As TestAssy
+            Dim errorAssembly As ErrorAssy
+            Dim testAssembly As TestAssy
 
-            If Not tvAsmView.Nodes.ContainsKey(tsty.Name) Then
+            If Not tvAsmView.Nodes.ContainsKey(infoAssembly.Name) Then
                 nsub += 1
-                asyRow = TryCast(tsty, TestAssy)
-                If Not IsNothing(asyRow) Then
-                    setNode = tvAsmView.Nodes.Insert(nsub, tsty.Name, tsty.Name)
+                testAssembly = TryCast(infoAssembly, TestAssy)
+                If Not IsNothing(testAssembly) Then
+                    setNode = tvAsmView.Nodes.Insert(nsub, infoAssembly.Name, infoAssembly.Name)
                     ' The Tag records the DisplayInternals value the children were built with.
                     ' BeforeExpand rebuilds the children whenever the current value differs.
                     setNode.Tag = ClassMasterRuntime.DisplayInternals
@@ -124,18 +122,18 @@ Partial Public Class tester
                     ' Anything that is not a TestAssy is treated as an ErrorAssy. Its only child
                     ' is the load error text, with no placeholder, so expanding it never loads
                     ' members.
-                    errorRow = CType(tsty, ErrorAssy)
-                    setNode = tvAsmView.Nodes.Insert(nsub, tsty.Name, tsty.Name)
+                    errorAssembly = CType(infoAssembly, ErrorAssy)
+                    setNode = tvAsmView.Nodes.Insert(nsub, infoAssembly.Name, infoAssembly.Name)
                     setNode.ImageKey = "error"
                     setNode.SelectedImageKey = "error"
-                    Dim anode As TreeNode = setNode.Nodes.Add(errorRow.LoadError)
-                    anode.ImageKey = "error"
-                    anode.SelectedImageKey = "error"
+                    Dim errorNode As TreeNode = setNode.Nodes.Add(errorAssembly.LoadError)
+                    errorNode.ImageKey = "error"
+                    errorNode.SelectedImageKey = "error"
                 End If
             Else
                 ' A name that already has a root node gets no second node. Instead nsub jumps to
                 ' that node's index, so the next new assembly is inserted after it.
-                nsub = tvAsmView.Nodes.IndexOfKey(tsty.Name)
+                nsub = tvAsmView.Nodes.IndexOfKey(infoAssembly.Name)
             End If
         Next
 
@@ -182,7 +180,6 @@ Partial Public Class tester
     End Sub
 
     Private Sub LoadTypeMembers(ByVal tstType As TestType, ByVal typeNode As TreeNode)
-        Dim FieldImageKey As String = String.Empty
         Dim tstField As TestField
         For Each tstField In tstType.Fields
             With typeNode.Nodes.Add(tstField.Signature)
@@ -288,10 +285,9 @@ Partial Public Class tester
 
     Private Sub tvAsmView_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles tvAsmView.BeforeExpand
         Dim testNameSpace As TestNamespace
-        Dim testassyCard As TestAssy = Nothing
+        Dim testAssembly As TestAssy = Nothing
         Dim testtype As TestType
-        Dim errorType As ErrorAssy = Nothing
-        Dim partialAssyRow As TestAssy = Nothing
+        Dim nodeAssembly As TestAssy = Nothing
         Try
             Cursor = Cursors.WaitCursor
             tvAsmView.Cursor = Cursors.WaitCursor
@@ -300,7 +296,7 @@ Partial Public Class tester
             ' A node whose assembly name is not in tstAsms is left as it is. The Finally block
             ' still restores the cursors.
             If tstAsms.ContainsKey(asyName) Then
-                partialAssyRow = CType(tstAsms(asyName), TestAssy)
+                nodeAssembly = CType(tstAsms(asyName), TestAssy)
             Else
                 Exit Sub
             End If
@@ -311,11 +307,11 @@ Partial Public Class tester
                 If e.Node.FirstNode.Text = "dummynode" Or e.Node.Tag <> ClassMasterRuntime.DisplayInternals Then
                     e.Node.Nodes.Clear()
                     If _appSettings.GroupByNamespace Then
-                        For Each testNameSpace In partialAssyRow.Namespaces.Values
+                        For Each testNameSpace In nodeAssembly.Namespaces.Values
                             LoadNameSpace(testNameSpace, e.Node)
                         Next
                     Else
-                        For Each testtype In partialAssyRow.Types.Values
+                        For Each testtype In nodeAssembly.Types.Values
                             LoadType(testtype, e.Node)
                         Next
                     End If
@@ -326,7 +322,7 @@ Partial Public Class tester
             If TypeImageList.IsNameSpace(e.Node.ImageKey) Then
                 If e.Node.FirstNode.Text = "dummynode" Or e.Node.Tag <> ClassMasterRuntime.DisplayInternals Then
                     e.Node.Nodes.Clear()
-                    testNameSpace = partialAssyRow.Namespaces(e.Node.Text)
+                    testNameSpace = nodeAssembly.Namespaces(e.Node.Text)
                     For Each testtype In testNameSpace.Types.Values
                         LoadType(testtype, e.Node)
                     Next
@@ -341,9 +337,9 @@ Partial Public Class tester
                     If _appSettings.GroupByNamespace Then
                         ' With namespace grouping the type is looked up in its namespace; without
                         ' it, directly in the assembly.
-                        ct = partialAssyRow.Namespaces(NodeSearcher.GetNodeNamespaceName(e.Node))
+                        ct = nodeAssembly.Namespaces(NodeSearcher.GetNodeNamespaceName(e.Node))
                     Else
-                        ct = partialAssyRow
+                        ct = nodeAssembly
                     End If
                     If ct.Types.ContainsKey(e.Node.Text) Then
                         LoadTypeMembers(ct.Types(e.Node.Text), e.Node)
@@ -353,10 +349,10 @@ Partial Public Class tester
                         ' searched and the first one holding that name wins. ErrorAssy entries are
                         ' skipped.
                         For Each asy As IInfoAssembly In tstAsms
-                            testassyCard = TryCast(asy, TestAssy)
-                            If Not IsNothing(testassyCard) Then
-                                If testassyCard.Types.ContainsKey(e.Node.Text) Then
-                                    LoadTypeMembers(testassyCard.Types(e.Node.Text), e.Node)
+                            testAssembly = TryCast(asy, TestAssy)
+                            If Not IsNothing(testAssembly) Then
+                                If testAssembly.Types.ContainsKey(e.Node.Text) Then
+                                    LoadTypeMembers(testAssembly.Types(e.Node.Text), e.Node)
                                     e.Node.Tag = ClassMasterRuntime.DisplayInternals
                                     Exit For
                                 End If
@@ -445,14 +441,14 @@ Partial Public Class tester
         Dim cm As CurrencyManager = CType(BindingContext(sender.DataSource, sender.DataMember), CurrencyManager)
         Dim dv As DataView = CType(cm.List, DataView)
 
-        Dim cols As Integer = 0
+        Dim selectedRows As Integer = 0
         For row As Integer = 0 To dv.Count - 1
             If sender.IsSelected(row) = True Then
-                cols = cols + 1
+                selectedRows = selectedRows + 1
             End If
         Next
 
-        Return (cols = 1)
+        Return (selectedRows = 1)
     End Function
 
     Private Sub DisplayTime(ByVal time As String)
@@ -476,40 +472,37 @@ Partial Public Class tester
     End Sub
 
     Private Sub RunScript()
-        Try
-            ' Recorded before running so the form's close handler saves it as the last run.
-            _lastExecute = GetNormalizeFavoritePath(tvAsmView.SelectedNode)
-            ' Input values are saved first so the script passed to the profiler includes them.
-            _tsd.SaveInputValues()
-            If Not _tp Is Nothing Then
-                _tp.LoadScript(_tsd.Script)
-            Else
-                _tp = New TestProfiler(_tsd.Script)
-            End If
-            ' In multi-thread mode the run is handed to the background worker. Otherwise
-            ' ExecuteTest runs on the UI thread and blocks it until it finishes.
-            If Not ClassMasterRuntime.SingleThread Then
-                StartDisplayBusy("Executing...")
-                Application.DoEvents()
-                Cursor.Current = Cursors.WaitCursor
-                _backgroundExecutor.RunWorkerAsync()
-                Application.DoEvents()
-            Else
-                ExecuteTest()
-            End If
-        Finally
-        End Try
+        ' Recorded before running so the form's close handler saves it as the last run.
+        _lastExecute = GetNormalizeFavoritePath(tvAsmView.SelectedNode)
+        ' Input values are saved first so the script passed to the profiler includes them.
+        _tsd.SaveInputValues()
+        If Not _tp Is Nothing Then
+            _tp.LoadScript(_tsd.Script)
+        Else
+            _tp = New TestProfiler(_tsd.Script)
+        End If
+        ' In multi-thread mode the run is handed to the background worker. Otherwise
+        ' ExecuteTest runs on the UI thread and blocks it until it finishes.
+        If Not ClassMasterRuntime.SingleThread Then
+            StartDisplayBusy("Executing...")
+            Application.DoEvents()
+            Cursor.Current = Cursors.WaitCursor
+            _backgroundExecutor.RunWorkerAsync()
+            Application.DoEvents()
+        Else
+            ExecuteTest()
+        End If
     End Sub
 
     Private Sub DisplayMethodParms()
-        Dim folder As String = tvAsmView.SelectedNode.FullPath
+        Dim nodePath As String = tvAsmView.SelectedNode.FullPath
 
-        Dim partialsubfolders As String() = folder.Split(CChar("\"))
+        Dim pathSegments As String() = nodePath.Split(CChar("\"))
         ' The second-to-last path segment is the text of the member's parent node. When it differs
         ' from the type name, the method is taken from the interface of that name in
         ' RootType.Interfaces. For example, a path ending "Foo\Implemented Interfaces\IBar\Baz()"
         ' gives "IBar".
-        Dim nodeNamespace As String = partialsubfolders(partialsubfolders.Length - 2)
+        Dim parentName As String = pathSegments(pathSegments.Length - 2)
         Dim nodeName As String = tvAsmView.SelectedNode.Text
         Dim nodeAssembly As String = NodeSearcher.GetNodeAssemblyName(tvAsmView.SelectedNode)
         Dim nodeType As String = NodeSearcher.GetNodeTypeName(tvAsmView.SelectedNode)
@@ -518,9 +511,9 @@ Partial Public Class tester
         _tsd.TestType = RootType.GetTestType
 
         Dim tm As TestMethod
-        If Not nodeType = nodeNamespace Then
-            Dim itp As TestType = RootType.Interfaces(nodeNamespace)
-            tm = itp.GetTestMethod(nodeName)
+        If Not nodeType = parentName Then
+            Dim interfaceType As TestType = RootType.Interfaces(parentName)
+            tm = interfaceType.GetTestMethod(nodeName)
         Else
             tm = RootType.GetTestMethod(nodeName)
         End If
@@ -537,7 +530,6 @@ Partial Public Class tester
 
     Private Sub cmbConstructors_DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs) Handles cmbConstructors.DrawItem
         Dim nodeAssembly As String
-        Dim nodeName As String = String.Empty
         Dim nodeType As String
         Dim RootType As TestType
 
@@ -572,7 +564,6 @@ Partial Public Class tester
         CleanUpLastTestObjects()
         Dim nodeAssembly As String = NodeSearcher.GetNodeAssemblyName(tvAsmView.SelectedNode)
         Dim nodeType As String = NodeSearcher.GetNodeTypeName(tvAsmView.SelectedNode)
-        Dim nodeName As String = tvAsmView.SelectedNode.Text
         Dim RootType As TestType
 
         If TypeImageList.IsType(tvAsmView.SelectedNode.ImageKey) Then
