@@ -25,27 +25,27 @@ Public Class ImgReflect
     End Function
 
     Shared Function IsAssembly(ByVal imgIndex As Int32) As Boolean
-        Dim absArr() As Int32 = {1}
+        Dim asmArr() As Int32 = {1}
 
-        If Array.IndexOf(absArr, imgIndex) > -1 Then Return True
+        If Array.IndexOf(asmArr, imgIndex) > -1 Then Return True
     End Function
 
     Shared Function IsAssemblies(ByVal imgIndex As Int32) As Boolean
-        Dim absArr() As Int32 = {11}
+        Dim asmsArr() As Int32 = {11}
 
-        If Array.IndexOf(absArr, imgIndex) > -1 Then Return True
+        If Array.IndexOf(asmsArr, imgIndex) > -1 Then Return True
     End Function
 
     Shared Function IsField(ByVal imgIndex As Int32) As Boolean
-        Dim absArr() As Int32 = {24, 32, 31, 30}
+        Dim fieldArr() As Int32 = {24, 32, 31, 30}
 
-        If Array.IndexOf(absArr, imgIndex) > -1 Then Return True
+        If Array.IndexOf(fieldArr, imgIndex) > -1 Then Return True
     End Function
 
     Shared Function IsImplementedInterfaces(ByVal imgIndex As Int32) As Boolean
-        Dim absArr() As Int32 = {27}
+        Dim ifaceArr() As Int32 = {27}
 
-        If Array.IndexOf(absArr, imgIndex) > -1 Then Return True
+        If Array.IndexOf(ifaceArr, imgIndex) > -1 Then Return True
     End Function
 
 End Class

@@ -1,4 +1,4 @@
-Imports IxbeRix.CDReflect
+Imports IxbeRix.Reflection
 Public Class ObjectViewer
     Inherits PropertyGrid
 

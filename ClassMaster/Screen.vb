@@ -20,7 +20,7 @@ Public Class Screen
     ''' <summary>
     ''' Saved width of the assembly view, kept apart from the window size.
     ''' </summary>
-    Private _assViewWidth As String
+    Private _assemblyViewWidth As String
 
     <XmlAttribute()> _
     Public Property Name() As String
@@ -85,10 +85,10 @@ Public Class Screen
     <XmlAttribute()> _
     Public Property AssemblyViewWidth() As String
         Get
-            Return _assViewWidth
+            Return _assemblyViewWidth
         End Get
         Set(ByVal value As String)
-            _assViewWidth = value
+            _assemblyViewWidth = value
         End Set
     End Property
 End Class

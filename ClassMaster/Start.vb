@@ -1,4 +1,4 @@
-Imports CDUtilities
+Imports IxbeRix.Utilities
 Imports ElviNia.ClientActivation
 
 ''' <summary>
@@ -20,12 +20,12 @@ Module Start
         Dim splashScreen As New ClassSplash
         ' The mutex is named after the entry assembly's full name (name, version, culture, key).
         ' Only a second copy of the same build is refused.
-        Dim mutextname As String = System.Reflection.Assembly.GetEntryAssembly().FullName.ToString()
+        Dim mutexName As String = System.Reflection.Assembly.GetEntryAssembly().FullName
 
         Dim createdNew As Boolean
         ' The mutex asks for initial ownership. createdNew is False when another instance already
         ' holds the name, and this copy then ends without showing any window.
-        Dim mutex As New System.Threading.Mutex(True, mutextname, createdNew)
+        Dim mutex As New System.Threading.Mutex(True, mutexName, createdNew)
         Try
             If createdNew Then
                 Dim custattribs() As Object = System.Reflection.Assembly.GetExecutingAssembly().GetCustomAttributes(True)

@@ -1,7 +1,7 @@
 Option Explicit On 
 
 Imports System.Web
-Imports CDTypeImages
+Imports IxbeRix.TypeImages
 Imports System.Windows.Forms
 Imports ClassMaster.Services
 Imports ClassMaster.Runtime

@@ -2,7 +2,7 @@ Option Explicit On
 Option Strict On
 
 Imports Microsoft.Win32
-Imports IxbeRix.Services
+Imports ClassMaster.Services
 Imports System.Xml
 
 Public Class TesterConfig
@@ -21,7 +21,7 @@ Public Class TesterConfig
         Dim assemblyNode As XmlNode
         Dim row As DataRow
         Dim dt As DataTable = New DataTable
-        Dim ns As XmlNode
+        Dim scopeNode As XmlNode
         Dim colTypeString As Type = System.Type.GetType("System.String")
 
         ' Add an assembly column to the DataTable
@@ -37,12 +37,12 @@ Public Class TesterConfig
                 row("Assembly") = assemblyNode.InnerText.Trim()
                 dt.Rows.Add(row)
             Next
-            ns = xmlDoc.SelectSingleNode("//assemblyScope")
-            If ns Is Nothing Then
+            scopeNode = xmlDoc.SelectSingleNode("//assemblyScope")
+            If scopeNode Is Nothing Then
                 _publicOnly = True
             Else
-                If Not (ns.Attributes.GetNamedItem("publicOnly") Is Nothing) Then
-                    Dim scope As String = ns.Attributes.GetNamedItem("publicOnly").Value
+                If Not (scopeNode.Attributes.GetNamedItem("publicOnly") Is Nothing) Then
+                    Dim scope As String = scopeNode.Attributes.GetNamedItem("publicOnly").Value
                     If scope.ToUpper = "TRUE" Then
                         _publicOnly = True
                     Else
@@ -69,7 +69,7 @@ Public Class TesterConfig
 
         Dim root As XmlNode = assemblyDoc.DocumentElement
         Dim testNode As XmlNode = assemblyDoc.SelectSingleNode("//testing")
-        Dim asmNode As XmlNode = assemblyDoc.CreateNode(XmlNodeType.Element, "assembly", String.Empty)
+        Dim asmNode As XmlNode
         Dim asmsNode As XmlNode = assemblyDoc.SelectSingleNode("//assemblies").CloneNode(False)
         Dim oldAsmsNode As XmlNode = assemblyDoc.SelectSingleNode("//assemblies")
         Dim asm As DataRow
