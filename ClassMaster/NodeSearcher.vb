@@ -37,7 +37,6 @@ Public Class NodeSearcher
         Dim methodSig As StringBuilder = New StringBuilder
         Dim parm As ParameterInfo
         Dim parms() As ParameterInfo = method.GetParameters()
-        methodSig = New StringBuilder
 
         If method.MemberType = MemberTypes.Constructor Then
             methodSig.Append("New" & "(")
@@ -172,7 +171,6 @@ Public Class NodeSearcher
     End Function
 
     Public Function GetAssemblyNode(ByVal node As TreeNode) As TreeNode
-        Dim parts() As String = node.FullPath.Split("\"c)
         Dim AssemblyNode As TreeNode = FindNodeFromTreeView(_tvAsmView, GetNodeAssemblyName(node).Trim, False)
         Return AssemblyNode
     End Function
@@ -198,7 +196,7 @@ Public Class NodeSearcher
             typeAndAssemblyArray = objectToTest.GetType.GetGenericTypeDefinition.AssemblyQualifiedName.Split(New Char() {","c})
         End If
 
-        Dim AssemblyNode As TreeNode = FindNodeFromTreeView(_tvAsmView, typeAndAssemblyArray(1).Trim, False)
+        Dim AssemblyNode As TreeNode = FindNodeFromTreeView(_tvAsmView, typeAndAssemblyArray(cAssemblyName).Trim, False)
 
         If AssemblyNode IsNot Nothing Then
             ' A "dummynode" first child marks children that are not loaded yet. Selecting and
@@ -219,9 +217,9 @@ Public Class NodeSearcher
 
             ' The namespace is asked of ITypeInfoService rather than parsed from the type name.
             ' The namespace node's key is assembly\namespace.
-            Dim [nameSpace] As String = tis.GetNamespace(typeAndAssemblyArray(1).Trim, typeAndAssemblyArray(0).Trim)
+            Dim [nameSpace] As String = tis.GetNamespace(typeAndAssemblyArray(cAssemblyName).Trim, typeAndAssemblyArray(cTypeName).Trim)
             ' searchChildren True matches the key at any depth under the assembly node.
-            Dim NamespaceNode As TreeNode = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(1).Trim & "\" & [nameSpace], True)
+            Dim NamespaceNode As TreeNode = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(cAssemblyName).Trim & "\" & [nameSpace], True)
             If IsNothing(NamespaceNode) Then
                 Return False
             End If
@@ -229,10 +227,10 @@ Public Class NodeSearcher
                 _tvAsmView.SelectedNode = NamespaceNode
                 _tvAsmView.SelectedNode.Expand()
             End If
-            ob = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(1).Trim & "\" & [nameSpace] & "\" & typeAndAssemblyArray(0).Trim, True)
+            ob = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(cAssemblyName).Trim & "\" & [nameSpace] & "\" & typeAndAssemblyArray(cTypeName).Trim, True)
         Else
             ' Without grouping, type nodes are direct children of the assembly node.
-            ob = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(1).Trim & "\" & typeAndAssemblyArray(0).Trim, False)
+            ob = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(cAssemblyName).Trim & "\" & typeAndAssemblyArray(cTypeName).Trim, False)
         End If
 
         ' An array whose own type is not found goes on to the base-type search below.
@@ -246,10 +244,10 @@ Public Class NodeSearcher
             Return True
         End If
 
-        'last restort is to search for the base type and expand that one.  Must do this if we can't find the element...
+        'last resort is to search for the base type and expand that one.  Must do this if we can't find the element...
         If objectToTest.GetType.IsArray Then
             typeAndAssemblyArray = objectToTest.GetType.BaseType.AssemblyQualifiedName.Split(New Char() {","c})
-            ob = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(1).Trim & "\" & typeAndAssemblyArray(0).Trim, False)
+            ob = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(cAssemblyName).Trim & "\" & typeAndAssemblyArray(cTypeName).Trim, False)
             If ob IsNot Nothing Then
                 _tvAsmView.SelectedNode = ob
                 _tvAsmView.SelectedNode.Expand()
@@ -271,9 +269,9 @@ Public Class NodeSearcher
     ''' <returns>Found</returns>
     ''' <remarks></remarks>
     Public Function FindNodeForType(ByVal objectToTest As Type, ByVal methodToTest As MethodBase, ByVal useNamespace As Boolean) As Boolean
-        Dim AqdAssembly As String = objectToTest.AssemblyQualifiedName
-        Dim typeAndAssemblyArray() As String = AqdAssembly.Split(New Char() {","c})
-        Dim AssemblyNode As TreeNode = FindNodeFromTreeView(_tvAsmView, typeAndAssemblyArray(1).Trim, False)
+        Dim qualifiedName As String = objectToTest.AssemblyQualifiedName
+        Dim typeAndAssemblyArray() As String = qualifiedName.Split(New Char() {","c})
+        Dim AssemblyNode As TreeNode = FindNodeFromTreeView(_tvAsmView, typeAndAssemblyArray(cAssemblyName).Trim, False)
         If Not IsNothing(AssemblyNode) Then
             If AssemblyNode.Nodes.Count > 0 AndAlso AssemblyNode.FirstNode.Text = "dummynode" Then
                 _tvAsmView.SelectedNode = AssemblyNode
@@ -283,8 +281,8 @@ Public Class NodeSearcher
             Return False
         End If
 
-        Dim AssemblyName As String = typeAndAssemblyArray(1).Trim
-        Dim TypeName As String = typeAndAssemblyArray(0).Trim
+        Dim AssemblyName As String = typeAndAssemblyArray(cAssemblyName).Trim
+        Dim TypeName As String = typeAndAssemblyArray(cTypeName).Trim
         Dim NamespaceNode As TreeNode = Nothing
         Dim nodePath As String
 
@@ -346,10 +344,10 @@ Public Class NodeSearcher
             Return True
         End If
 
-        'last restort is to search for the base type and expand that one.  Must do this if we can't find the element...
+        'last resort is to search for the base type and expand that one.  Must do this if we can't find the element...
         If objectToTest.IsArray Then
             typeAndAssemblyArray = objectToTest.BaseType.AssemblyQualifiedName.Split(New Char() {","c})
-            ob = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(1).Trim & "\" & typeAndAssemblyArray(0).Trim, False)
+            ob = FindNodeFromNode(AssemblyNode, typeAndAssemblyArray(cAssemblyName).Trim & "\" & typeAndAssemblyArray(cTypeName).Trim, False)
             If ob IsNot Nothing Then
                 _tvAsmView.SelectedNode = ob
                 _tvAsmView.SelectedNode.Expand()
@@ -432,7 +430,7 @@ Public Class NodeSearcher
                 End If
 
                 If parts.Length > 2 Then
-                    Dim MethodSig As String = parts(2)
+                    Dim MethodSig As String = parts(cMethodSignature)
 
                     ' compose the filter names
                     For Each child As TreeNode In ob.Nodes
