@@ -85,11 +85,11 @@ Public Class TestInputDisplay
 
 #Region " Form Events "
     Protected Sub TestInputDisplay_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim liteHouse As ClassMasterRuntime = New ClassMasterRuntime
+        Dim cmRuntime As ClassMasterRuntime = New ClassMasterRuntime
 
         ' The form registers itself once with the editor service, and FormClosed removes it.
         If IsNothing(_editorService) Then
-            _editorService = CType(liteHouse.GetService(GetType(ITypeEditorService)), ITypeEditorService)
+            _editorService = CType(cmRuntime.GetService(GetType(ITypeEditorService)), ITypeEditorService)
             _editorService.AddOpenEditor(Me)
         End If
 
@@ -107,9 +107,9 @@ Public Class TestInputDisplay
         Me.Text = "Method name: " & _param.MemberName
         lblInputName.Text = "Input name: " & _param.Name
         If _param.IsGeneric Then
-            lblTypeName.Text = "Generic input type: " & _paramType.Name & " (" & _paramType.Name.ToString & ")"
+            lblTypeName.Text = "Generic input type: " & _paramType.Name & " (" & _paramType.Name & ")"
         Else
-            lblTypeName.Text = "Input type: " & _paramType.Name & " (" & _paramType.Name.ToString & ")"
+            lblTypeName.Text = "Input type: " & _paramType.Name & " (" & _paramType.Name & ")"
         End If
 
         ' The enum and primitive tests must come before IsValueType below, because both are value
@@ -149,7 +149,7 @@ Public Class TestInputDisplay
         dr.actionType = "OBJECT"
         dr.returnObject = _displayParameter
         If Not IsNothing(_displayParameter) Then
-            dr.returnDescription = _displayParameter.GetType.FullName.ToString
+            dr.returnDescription = _displayParameter.GetType.FullName
         Else
             dr.returnDescription = "Null"
         End If
@@ -194,13 +194,13 @@ Public Class TestInputDisplay
                     MsgBox(errMsg)
                 End If
             Case "Get from clipboard..."
-                Dim liteHouse As ClassMasterRuntime = New ClassMasterRuntime
-                Dim clipBoardservice As IClipboardService = CType(liteHouse.GetService(GetType(IClipboardService)), IClipboardService)
+                Dim cmRuntime As ClassMasterRuntime = New ClassMasterRuntime
+                Dim clipBoardservice As IClipboardService = CType(cmRuntime.GetService(GetType(IClipboardService)), IClipboardService)
                 Dim retObj As Object = clipBoardservice.GetFromClipboard
                 If IsNothing(retObj) = False Then
                     dr.actionType = "CLIPBOARD"
                     dr.returnObject = retObj
-                    dr.returnDescription = retObj.GetType.FullName.ToString
+                    dr.returnDescription = retObj.GetType.FullName
                 End If
             Case "Get from saved test..."
                 d.Title = "Load test script"
@@ -281,8 +281,6 @@ Public Class TestInputDisplay
         _comboAction.Text = result.returnDescription
 
         If result.actionType = "CLIPBOARD" Then
-            Dim liteHouse As ClassMasterRuntime = New ClassMasterRuntime
-            Dim clipBoardservice As IClipboardService = CType(liteHouse.GetService(GetType(IClipboardService)), IClipboardService)
             ' ProcessDialog sets CLIPBOARD only with a non-null object. Otherwise the current
             ' value is kept.
             If Not IsNothing(result.returnObject) Then
@@ -301,36 +299,36 @@ Public Class TestInputDisplay
 
     Private Sub CreateEnumListBox()
         Dim idx As Integer
-        Dim flgs As Boolean
+        Dim isFlags As Boolean
         Dim lb As New ListBox
         lb.Tag = "Enums"
-        Dim eF() As FieldInfo = _paramType.GetFields()
+        Dim enumFields() As FieldInfo = _paramType.GetFields()
         If _paramType.IsDefined(GetType(FlagsAttribute), False) Then
             lb.SelectionMode = SelectionMode.MultiSimple
-            flgs = True
+            isFlags = True
         Else
             lb.SelectionMode = SelectionMode.One
-            flgs = False
+            isFlags = False
         End If
 
         lb.DisplayMember = "Name"
 
         ' GetFields on an enum also returns its instance field value__. The loop starts at 1 to
         ' skip index 0 for it.
-        For i As Integer = 1 To eF.GetUpperBound(0)
-            idx = lb.Items.Add(eF(i).GetValue(eF(i)))
+        For i As Integer = 1 To enumFields.GetUpperBound(0)
+            idx = lb.Items.Add(enumFields(i).GetValue(enumFields(i)))
             ' The comparisons below are late-bound. Only a value-type _paramVal preselects
             ' anything; a string value does not.
             If _paramVal IsNot Nothing AndAlso _paramVal.GetType.IsValueType Then
-                If flgs Then
+                If isFlags Then
                     ' For flags, every constant whose bits overlap the value is selected. For
                     ' example, value 3 selects constants 1 and 2. A constant of 0 never matches.
-                    If (_paramVal And eF(i).GetValue(eF(i))) Then
+                    If (_paramVal And enumFields(i).GetValue(enumFields(i))) Then
                         lb.SelectedIndex = idx
                     End If
                 Else
                     ' For a non-flags enum, only the constant equal to the value is selected.
-                    If _paramVal = eF(i).GetValue(eF(i)) Then
+                    If _paramVal = enumFields(i).GetValue(enumFields(i)) Then
                         lb.SelectedIndex = idx
                     End If
                 End If
@@ -455,7 +453,7 @@ Public Class TestInputDisplay
             If _paramVal.GetType.IsValueType Or GetType(String).IsAssignableFrom(_paramVal.GetType) Then
                 _comboAction.Text = _paramVal.ToString
             Else
-                _comboAction.Text = _paramVal.GetType.FullName.ToString
+                _comboAction.Text = _paramVal.GetType.FullName
             End If
             _comboAction.Tag = _paramVal
         End If
@@ -494,41 +492,41 @@ Public Class TestInputDisplay
 
     End Sub
     Private Sub CreateInputArray()
-        Dim paramt As New DataTable("Inputs")
-        Dim parms As New DataSet
+        Dim inputTable As New DataTable("Inputs")
+        Dim inputSet As New DataSet
         Dim dr As DataRow
 
         _dgInput = New DataGrid
         _butClipBoard = New Button
         _lblInputType = New Label
 
-        paramt.Columns.Add("Input", Type.GetType("System.Object"))
+        inputTable.Columns.Add("Input", Type.GetType("System.Object"))
 
         ' IsSubclassOf(Array) holds for any array type, and only the first dimension is read. With
         ' no array, one DBNull row gives the grid an empty row to edit.
         If _paramVal IsNot Nothing AndAlso _paramVal.GetType.IsSubclassOf(GetType(Array)) Then
 
             For i As Integer = 0 To _paramVal.GetUpperBound(0)
-                dr = paramt.NewRow
+                dr = inputTable.NewRow
                 dr("Input") = _paramVal(i)
-                paramt.Rows.Add(dr)
+                inputTable.Rows.Add(dr)
             Next
 
         Else
-            dr = paramt.NewRow
+            dr = inputTable.NewRow
             dr("Input") = DBNull.Value
-            paramt.Rows.Add(dr)
+            inputTable.Rows.Add(dr)
         End If
 
         ' Marks the initial rows as unchanged.
-        paramt.AcceptChanges()
-        parms.Tables.Add(paramt)
+        inputTable.AcceptChanges()
+        inputSet.Tables.Add(inputTable)
 
         _dgInput.Tag = "ArrayInputs"
         _dgInput.Width = 250
         _dgInput.Height = 275
         _dgInput.PreferredColumnWidth = 400
-        _dgInput.SetDataBinding(parms, "Inputs")
+        _dgInput.SetDataBinding(inputSet, "Inputs")
 
         Dim tips As New ReDisplayableToolTip
         tips.SetToolTip(_butClipBoard, "Get from clipboard")
@@ -574,7 +572,7 @@ Public Class TestInputDisplay
     End Sub
     Private Sub _butDisplayParm_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles _butDisplayParm.Click
         _parmViewer = New ParmViewer(_displayParameter)
-        _parmViewer.Text = _displayParameter.GetType.FullName.ToString
+        _parmViewer.Text = _displayParameter.GetType.FullName
         _parmViewer.ShowDialog()
         _displayParameter = _parmViewer.EditedParm
         _parmViewer.Close()
@@ -610,9 +608,9 @@ Public Class TestInputDisplay
         Me.Close()
     End Sub
     Private Sub _butClipBoard_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles _butClipBoard.Click
-        Dim lh As New ClassMasterRuntime
-        Dim cls As IClipboardService = CType(lh.GetService(GetType(IClipboardService)), IClipboardService)
-        Dim key As String = CType(cls.GetFromClipboard, String)
+        Dim cmRuntime As New ClassMasterRuntime
+        Dim clipBoardService As IClipboardService = CType(cmRuntime.GetService(GetType(IClipboardService)), IClipboardService)
+        Dim key As String = CType(clipBoardService.GetFromClipboard, String)
 
         If Not String.IsNullOrEmpty(key) Then
             _lblInputType.Text = "OBJECT"
@@ -620,7 +618,7 @@ Public Class TestInputDisplay
             ' the type of the object stored under it.
             _butClipBoard.Tag = key
             If _txtInput IsNot Nothing Then
-                _txtInput.Text = cls.GetObject(key).GetType.FullName.ToString
+                _txtInput.Text = clipBoardService.GetObject(key).GetType.FullName
             End If
         End If
     End Sub
@@ -641,14 +639,11 @@ Public Class TestInputDisplay
         openBracket = _comboAction.SelectedItem.ToString.IndexOf("<")
         closeBracket = _comboAction.SelectedItem.ToString.IndexOf(">")
 
-        action = String.Empty
         ' An earlier result is replayed below even when its text holds brackets, such as the
         ' XML contents of a file.
         If openBracket > -1 And closeBracket > -1 AndAlso Not _createdItems.Contains(_comboAction.SelectedItem.ToString) Then
             ' For "<New>", open is 0 and close is 4, so Substring(1, 3) gives "New".
             action = _comboAction.SelectedItem.ToString.Substring(openBracket + 1, closeBracket - openBracket - 1)
-        Else
-            action = String.Empty
         End If
 
         If action.Length > 0 Then
