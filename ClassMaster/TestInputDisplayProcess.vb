@@ -6,7 +6,7 @@ Imports IxbeRix.Utilities
 ''' </summary>
 Public Class TestInputDisplayProcess
     Dim _returnValue As Object
-    Dim _ccc As Control.ControlCollection
+    Dim _controls As Control.ControlCollection
     Private _type As Type
     Private _inputValid As Boolean
     ReadOnly Property InputValid() As Boolean
@@ -20,26 +20,26 @@ Public Class TestInputDisplayProcess
     ''' neither field is reset here.
     ''' </summary>
     Public Sub Load(ByVal controls As Control.ControlCollection, ByVal type As Type)
-        _ccc = controls
+        _controls = controls
         _type = type
 
         ' The order of these checks matters. Enums and primitives are also value types, so
         ' testing IsValueType first would send them to the object handler.
         If _type.IsEnum Then
-            Dim tie As New TestInputEnumType(_ccc, _type)
+            Dim tie As New TestInputEnumType(_controls, _type)
             _returnValue = tie.GetReturnType
             _inputValid = tie.InputValid
         ElseIf _type.IsPrimitive Or _type Is GetType(Decimal) Or _type Is GetType(DateTime) Then
-            Dim tiv As New TestInputValueType(_ccc, _type)
+            Dim tiv As New TestInputValueType(_controls, _type)
             _returnValue = tiv.GetReturnType
             _inputValid = tiv.InputValid
         ElseIf _type.IsInterface Then
             ' Declared As Object, so GetReturnType and InputValid are resolved at run time.
-            Dim tio As Object = New TestInputObjectType(_ccc, _type)
+            Dim tio As Object = New TestInputObjectType(_controls, _type)
             _returnValue = tio.GetReturnType
             _inputValid = CBool(tio.InputValid)
         ElseIf _type.IsClass Or _type.IsValueType Then
-            Dim tio As Object = New TestInputObjectType(_ccc, _type)
+            Dim tio As Object = New TestInputObjectType(_controls, _type)
             _returnValue = tio.GetReturnType
             _inputValid = CBool(tio.InputValid)
         End If
@@ -56,7 +56,7 @@ End Class 'TestInputDisplayProcess
 Friend Class TestInputEnumType
     Implements ITestInputType
 
-    Private _ccc As Control.ControlCollection
+    Private _controls As Control.ControlCollection
     Private _type As Type
     Private _returnType As Object
     Private _inputValid As Boolean
@@ -68,12 +68,12 @@ Friend Class TestInputEnumType
     End Property
 
     Public Sub New(ByVal controls As Control.ControlCollection, ByVal type As Type)
-        _ccc = controls
+        _controls = controls
         _type = type
         _returnType = ProcessType()
     End Sub
     Public Function ProcessType() As Object Implements ITestInputType.ProcessType
-        For Each ctrl As Control In _ccc
+        For Each ctrl As Control In _controls
             If ctrl.GetType Is GetType(ListBox) Then
                 If ctrl.Tag = "Enums" Then
                     Dim lstb As ListBox = CType(ctrl, ListBox)
@@ -111,13 +111,13 @@ End Class 'TestInputEnumType
 Friend Class TestInputObjectType
     Implements ITestInputType
 
-    Private _ccc As Control.ControlCollection
+    Private _controls As Control.ControlCollection
     Private _type As Type
     Private _returnType As Object
     Private _inputValid As Boolean
 
     Public Sub New(ByVal controls As Control.ControlCollection, ByVal type As Type)
-        _ccc = controls
+        _controls = controls
         _type = type
         _returnType = ProcessType()
     End Sub
@@ -130,20 +130,20 @@ Friend Class TestInputObjectType
         Dim ctrl As Control = Nothing
         Dim input As String = String.Empty
         Dim tag As Object = Nothing
-        Dim type As String = String.Empty
+        Dim mode As String = String.Empty
         Dim filename As String = String.Empty
         Dim ret As Object = Nothing
         ' When there are several Labels or ComboBoxes, the last one in control order decides.
-        For Each ctrl In _ccc
+        For Each ctrl In _controls
             If ctrl.GetType Is GetType(Label) Then
-                type = CStr(ctrl.Tag)
+                mode = CStr(ctrl.Tag)
             End If
             If ctrl.GetType Is GetType(ComboBox) Then
                 tag = ctrl.Tag
             End If
         Next
         ' The mode is upper-cased, so matching ignores case.
-        Select Case type.ToUpper
+        Select Case mode.ToUpper
             Case "OBJECT", "CLIPBOARD"
                 _inputValid = True
                 Try
@@ -221,13 +221,13 @@ End Class 'TestInputObjectType
 ''' </summary>
 Friend Class TestInputStringType
     Implements ITestInputType
-    Private _ccc As Control.ControlCollection
+    Private _controls As Control.ControlCollection
     Private _type As Type
     Private _returnType As Object
     Private _inputValid As Boolean
 
     Public Sub New(ByVal controls As Control.ControlCollection, ByVal type As Type)
-        _ccc = controls
+        _controls = controls
         _type = type
         _returnType = ProcessType()
     End Sub
@@ -243,7 +243,7 @@ Friend Class TestInputStringType
         Dim ctrl As Control
         Dim input As String = String.Empty
         ' The last "Input" TextBox in control order supplies the text.
-        For Each ctrl In _ccc
+        For Each ctrl In _controls
             If ctrl.GetType Is GetType(TextBox) Then
                 If ctrl.Tag = "Input" Then
                     input = ctrl.Text
@@ -279,7 +279,7 @@ End Class 'TestInputStringType
 ''' </summary>
 Friend Class TestInputValueType
     Implements ITestInputType
-    Private _ccc As Control.ControlCollection
+    Private _controls As Control.ControlCollection
     Private _type As Type
     Private _returnType As Object
     Private _inputValid As Boolean
@@ -291,13 +291,13 @@ Friend Class TestInputValueType
     End Property
 
     Public Sub New(ByVal controls As Control.ControlCollection, ByVal type As Type)
-        _ccc = controls
+        _controls = controls
         _type = type
         _returnType = ProcessType()
     End Sub
     Friend Function ProcessType() As Object Implements ITestInputType.ProcessType
         ' If there is no "Input" TextBox, the result is Nothing and InputValid stays False.
-        For Each ctrl As Control In _ccc
+        For Each ctrl As Control In _controls
             If ctrl.GetType Is GetType(TextBox) Then
                 If ctrl.Tag = "Input" Then
                     Return ConvertInput(ctrl.Text)
@@ -326,10 +326,6 @@ Friend Class TestInputValueType
                     Case "Int16"
                         Return CShort(input)
                     Case "Long"
-                        Return CLng(input)
-                    Case "Int16"
-                        Return CShort(input)
-                    Case "Int64"
                         Return CLng(input)
                     Case "Integer"
                         Return CInt(input)
@@ -385,7 +381,7 @@ End Class 'TestInputValueType
 ''' </summary>
 Friend Class TestInputXmlDocumentType
     Implements ITestInputType
-    Private _ccc As Control.ControlCollection
+    Private _controls As Control.ControlCollection
     Private _type As Type
     Private _returnType As Object
     Private _inputValid As Boolean
@@ -397,13 +393,13 @@ Friend Class TestInputXmlDocumentType
     End Property
 
     Public Sub New(ByVal controls As Control.ControlCollection, ByVal type As Type)
-        _ccc = controls
+        _controls = controls
         _type = type
         _returnType = ProcessType()
     End Sub
     Public Function ProcessType() As Object Implements ITestInputType.ProcessType
         Dim input As String = String.Empty
-        For Each ctrl As Control In _ccc
+        For Each ctrl As Control In _controls
             If ctrl.GetType Is GetType(TextBox) Then
                 If ctrl.Tag = "Input" Then
                     input = ctrl.Text
@@ -431,7 +427,7 @@ End Class 'TestInputXmlDocumentType
 ''' </summary>
 Friend Class TestInputXmlNodeListType
     Implements ITestInputType
-    Private _ccc As Control.ControlCollection
+    Private _controls As Control.ControlCollection
     Private _type As Type
     Private _returnType As Object
     Private _inputValid As Boolean
@@ -443,14 +439,14 @@ Friend Class TestInputXmlNodeListType
     End Property
 
     Public Sub New(ByVal controls As Control.ControlCollection, ByVal type As Type)
-        _ccc = controls
+        _controls = controls
         _type = type
         _returnType = ProcessType()
     End Sub
     Public Function ProcessType() As Object Implements ITestInputType.ProcessType
         Dim xpath As String = String.Empty
         Dim input As String = String.Empty
-        For Each ctrl As Control In _ccc
+        For Each ctrl As Control In _controls
             If ctrl.GetType Is GetType(TextBox) Then
                 If ctrl.Tag = "Input" Then
                     input = ctrl.Text
@@ -482,7 +478,7 @@ End Class 'TestInputXmlNodeListType
 ''' </summary>
 Friend Class TestInputXmlNodeType
     Implements ITestInputType
-    Private _ccc As Control.ControlCollection
+    Private _controls As Control.ControlCollection
     Private _type As Type
     Private _returnType As Object
     Private _inputValid As Boolean
@@ -494,14 +490,14 @@ Friend Class TestInputXmlNodeType
     End Property
 
     Public Sub New(ByVal controls As Control.ControlCollection, ByVal type As Type)
-        _ccc = controls
+        _controls = controls
         _type = type
         _returnType = ProcessType()
     End Sub
     Public Function ProcessType() As Object Implements ITestInputType.ProcessType
         Dim xpath As String = String.Empty
         Dim input As String = String.Empty
-        For Each ctrl As Control In _ccc
+        For Each ctrl As Control In _controls
             If ctrl.GetType Is GetType(TextBox) Then
                 If ctrl.Tag = "Input" Then
                     input = ctrl.Text
