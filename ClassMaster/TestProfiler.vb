@@ -167,21 +167,18 @@
 #End Region
 
         Dim tmStart, tmEnd As Date
-        Dim oMethodBase As Reflection.ConstructorInfo
+        Dim constructor As Reflection.ConstructorInfo
         tmStart = New Date(Now.Ticks)
 
-
-        oMethodBase = Nothing
-
         Try
-            oMethodBase = _testScript.GetInvokableConstructor()
+            constructor = _testScript.GetInvokableConstructor()
 
             ' When no invokable constructor is found, the existing test object is kept and the run
             ' still counts as a success.
-            If Not IsNothing(oMethodBase) Then
+            If Not IsNothing(constructor) Then
 
                 _objTest = _
-                    oMethodBase.Invoke( _
+                    constructor.Invoke( _
                         _testScript.GetNonGenericConstructorParamValues.ToArray)
 
             End If
@@ -291,19 +288,19 @@
         Dim tmStart, tmEnd As Date
         tmStart = New Date(Now.Ticks)
 
-        Dim oMethodBase As Reflection.ConstructorInfo
+        Dim constructor As Reflection.ConstructorInfo
 
         Try
 
             ' The constructor is run only when no test object exists yet.
             If _objTest Is Nothing Then
 
-                oMethodBase = _testScript.GetInvokableConstructor()
+                constructor = _testScript.GetInvokableConstructor()
 
-                If Not IsNothing(oMethodBase) Then
+                If Not IsNothing(constructor) Then
 
                     _objTest = _
-                        oMethodBase.Invoke( _
+                        constructor.Invoke( _
                             _testScript.GetNonGenericConstructorParamValues.ToArray)
 
                 End If

@@ -117,15 +117,15 @@ Friend Class TestScript
   End Sub
 
   Friend Sub Save(ByVal scriptFilePath As String)
-    Dim set_ As New UserAppSettings
-    Dim testPersister As New Persister(set_.TestingAssemblies)
+    Dim settings As New UserAppSettings
+    Dim testPersister As New Persister(settings.TestingAssemblies)
     testPersister.SaveSoapObject(scriptFilePath, Me)
 
   End Sub
 
   Private Function Load(ByVal scriptSource As String) As TestScript
-    Dim set_ As New UserAppSettings
-    Dim testPersister As New Persister(set_.TestingAssemblies)
+    Dim settings As New UserAppSettings
+    Dim testPersister As New Persister(settings.TestingAssemblies)
     Dim newScript As TestScript = DirectCast(testPersister.LoadSoapObject(scriptSource), TestScript)
     Return newScript
   End Function
@@ -166,22 +166,19 @@ Friend Class TestScript
 
         If CType(_objMethod, MethodInfo).IsGenericMethodDefinition Then
           Dim types As New List(Of Type)
-          Dim nonGenerics As List(Of Type) = New List(Of Type)
           For Each p As ParmInfo In GetAllMethodParameters()
             If p.IsGeneric Then
               types.Add(CType(Me.MethodParameters(p.Position), Type))
-            Else
-              nonGenerics.Add(p.ParmType)
             End If
           Next
           Return DirectCast(_objMethod, MethodInfo).MakeGenericMethod(types.ToArray)
         Else
           Dim paramTypes() As Type = GetMethodParamTypes(objTest.GetType, DirectCast(_objMethod, MethodInfo))
-          Dim intFlags As Integer = BindingFlags.Public Or BindingFlags.NonPublic Or _
+          Dim flags As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or _
             BindingFlags.Instance
           'find the method on the constructed type based on the 
           'generic type definition
-          _objMethod = objTest.GetType.GetMethod(_objMethod.Name, CType(intFlags, BindingFlags), Nothing, Nothing, paramTypes, Nothing)
+          _objMethod = objTest.GetType.GetMethod(_objMethod.Name, flags, Nothing, Nothing, paramTypes, Nothing)
         End If
       End If
     End If
@@ -193,12 +190,9 @@ Friend Class TestScript
     If Not IsNothing(_objMethod) Then
       If CType(_objMethod, MethodInfo).IsGenericMethodDefinition Then
         Dim types As New List(Of Type)
-        Dim nonGenerics As List(Of Type) = New List(Of Type)
         For Each p As ParmInfo In GetAllMethodParameters()
           If p.IsGeneric Then
             types.Add(CType(Me.MethodParameters(p.Position), Type))
-          Else
-            nonGenerics.Add(p.ParmType)
           End If
         Next
         Return DirectCast(_objMethod, MethodInfo).MakeGenericMethod(types.ToArray)
@@ -223,7 +217,7 @@ Friend Class TestScript
           nonGenerics.Add(If(p.ParmType.IsGenericParameter, types(p.ParmType.GenericParameterPosition), p.ParmType))
         End If
       Next
-      constructed = CType(_objType.GetGenericTypeDefinition.MakeGenericType(types.ToArray), Type)
+      constructed = _objType.GetGenericTypeDefinition.MakeGenericType(types.ToArray)
       Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public
       constr = constructed.GetConstructor(flags, Nothing, nonGenerics.ToArray, Nothing)
       _objType = constructed
@@ -242,7 +236,7 @@ Friend Class TestScript
     If Not IsNothing(_objConstr) AndAlso Not IsNothing(_objType) Then
       Dim objTypeBind As Type = CType(_objType, Type)
       If objTypeBind.IsGenericTypeDefinition Or objTypeBind.IsGenericType Then
-        constructedTypes = DirectCast(objTypeBind.GetGenericArguments, Type())
+        constructedTypes = objTypeBind.GetGenericArguments
         For Each constructedType As Type In constructedTypes
           Dim parmInfo As New ParmInfo
           With parmInfo
@@ -315,8 +309,6 @@ Friend Class TestScript
 
   Friend Sub SetNonGenericOutMethodParamValues(ByVal params() As Object)
     Dim parmList As List(Of ParmInfo) = GetAllMethodParameters()
-    Dim paramHolder() As Object = Nothing
-    Dim p As Integer = 0
     For q As Integer = 0 To parmList.Count - 1
       If Not parmList(q).IsGeneric AndAlso (parmList(q).ReflectedParmInfo.IsOut OrElse parmList(q).ParmType.IsByRef) Then
         Me.MethodParameters(q) = params(parmList(q).ReflectedParmInfo.Position)
