@@ -51,8 +51,8 @@ Public Class Favorites
     Private Sub lsvFavs_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvFavs.DoubleClick
         If lsvFavs.SelectedItems.Count = 1 Then
             ' Name is the position in _items, not the row's place on screen.
-            Dim name As Integer = Integer.Parse(lsvFavs.SelectedItems(0).Name)
-            Dim qualifiedString As String = _items.GetByIndex(name)
+            Dim position As Integer = Integer.Parse(lsvFavs.SelectedItems(0).Name)
+            Dim qualifiedString As String = _items.GetByIndex(position)
             Dim splitName As String() = qualifiedString.Split(New Char() {"\"c})
             ' This drops the last segment, which is the image key. For example, "a\b.C\M\img"
             ' becomes "a\b.C\M".
@@ -70,8 +70,8 @@ Public Class Favorites
 
     Private Sub btnGoto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGoto.Click
         If lsvFavs.SelectedItems.Count = 1 Then
-            Dim name As Integer = Integer.Parse(lsvFavs.SelectedItems(0).Name)
-            Dim qualifiedString As String = _items.GetByIndex(name)
+            Dim position As Integer = Integer.Parse(lsvFavs.SelectedItems(0).Name)
+            Dim qualifiedString As String = _items.GetByIndex(position)
             Dim splitName As String() = qualifiedString.Split(New Char() {"\"c})
             _selectedFav = String.Join("\", splitName, 0, splitName.Length - 1)
             DialogResult = Windows.Forms.DialogResult.OK
@@ -122,8 +122,7 @@ Public Class Favorites
         If _items IsNot Nothing Then
             Dim item As System.Collections.DictionaryEntry
             Dim lvi As ListViewItem
-            Dim itmName As String
-            Dim itmSpace As String
+            Dim namespaceName As String
             Dim endPos As Integer
             Dim splitStrings As String()
             Dim subItemsText As String()
@@ -133,17 +132,12 @@ Public Class Favorites
             ' by GetByIndex and RemoveAt.
             For Each item In _items
                 splitStrings = item.Value.Split("\")
-                If splitStrings.Length = 4 Then
-                    itmName = splitStrings(1).Trim & "." & splitStrings(2).Trim
-                Else
-                    itmName = splitStrings(1).Trim
-                End If
                 ' The last dot splits segment 1 into namespace and type. For example,
                 ' "System.IO.File" gives "System.IO" and "File"; with no dot the namespace is empty.
                 endPos = splitStrings(1).LastIndexOf(".")
-                itmSpace = If(endPos > -1, splitStrings(1).Substring(0, endPos), String.Empty)
+                namespaceName = If(endPos > -1, splitStrings(1).Substring(0, endPos), String.Empty)
                 typename = splitStrings(1).Substring(endPos + 1, splitStrings(1).Length - (endPos + 1))
-                subItemsText = New String() {splitStrings(2).Trim, typename, itmSpace}
+                subItemsText = New String() {splitStrings(2).Trim, typename, namespaceName}
                 ' Sub-item order must match the columns: Method, Type, Namespace. The last segment
                 ' is the image key.
                 lvi = New ListViewItem( _

@@ -63,7 +63,7 @@ Public Class ParmViewer
         End If
     End Sub
 
-    Private Sub OnGotoClick(ByVal send As Object, ByVal e As ClassMaster.Runtime.GotoRequestEventArgs) Handles displayParms.GotoClick
+    Private Sub OnGotoClick(ByVal sender As Object, ByVal e As ClassMaster.Runtime.GotoRequestEventArgs) Handles displayParms.GotoClick
         If Not IsNothing(_editorService) Then
             ' Every open editor, this one included, is closed before the request is forwarded.
             ' Nothing is sent if this form never registered.

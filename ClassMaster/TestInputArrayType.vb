@@ -11,7 +11,7 @@ Friend Class TestInputArrayType
 
 #Region "Private Members"
 
-    Private _ccc As Control.ControlCollection
+    Private _controls As Control.ControlCollection
     Private _type As Type
     Private _returnType As Object
     Private _inputValid As Boolean
@@ -19,7 +19,7 @@ Friend Class TestInputArrayType
 #End Region
 
     Sub New(ByVal controls As Control.ControlCollection, ByVal type As Type)
-        _ccc = controls
+        _controls = controls
         _type = type
         ' The input is read once here; GetReturnType hands back this cached value, so later
         ' changes to the form are not seen.
@@ -35,7 +35,7 @@ Friend Class TestInputArrayType
         Dim returnValue As Object
         Dim idx As Integer
 
-        For Each ctl In _ccc
+        For Each ctl In _controls
             If ctl.GetType Is GetType(Label) Then
                 If ctl.Tag = "InputType" Then arraylabel = ctl.Text
             End If
@@ -59,23 +59,22 @@ Friend Class TestInputArrayType
             If clipboardService.Contains(arrayText) Then
                 _inputValid = True
                 returnValue = clipboardService.GetObject(arrayText)  'we have an array in the clipboard
-            Else
             End If
 
         Else
 
             If Not dt Is Nothing Then
                 Dim dr As DataRow
-                Dim lp As Object
+                Dim inputArray As Object
                 ' The single constructor argument is the row count, so three grid rows give a
                 ' three-element array.
                 Dim args() As Object = {dt.Rows.Count}
 
                 ' create our array of objects
                 If Not _type.TypeInitializer Is Nothing Then
-                    lp = _type.TypeInitializer.Invoke(args)
+                    inputArray = _type.TypeInitializer.Invoke(args)
                 Else
-                    lp = Activator.CreateInstance(_type, args)
+                    inputArray = Activator.CreateInstance(_type, args)
                 End If
 
                 Try ' to fill the array
@@ -83,7 +82,7 @@ Friend Class TestInputArrayType
                     For Each dr In dt.Rows
                         ' Only the first column of each row is used, and the element is set
                         ' through late binding.
-                        lp(idx) = dr(0)
+                        inputArray(idx) = dr(0)
                         idx += 1
                     Next
                 Catch ex As Exception
@@ -91,7 +90,7 @@ Friend Class TestInputArrayType
                     ' the failure.
                     _inputValid = False
                 End Try
-                returnValue = lp
+                returnValue = inputArray
             Else
                 _inputValid = False
             End If

@@ -110,19 +110,19 @@ Friend Class TestScriptDisplay
         Dim row As DataRow
         Dim dt As DataTable
         dt = New DataTable("Inputs")
-        Dim tP As ParmInfo
-        Dim strListType As Type
-        strListType = Type.GetType("System.String")
-        dt.Columns.Add("Name", strListType)
-        dt.Columns.Add("Type", strListType)
+        Dim parm As ParmInfo
+        Dim stringType As Type
+        stringType = Type.GetType("System.String")
+        dt.Columns.Add("Name", stringType)
+        dt.Columns.Add("Type", stringType)
         dt.Columns.Add("Input", Type.GetType("System.Object"))
         Dim index As Integer
         ' index keeps each row aligned with the saved value at the same position in
         ' MethodParameters.
-        For Each tP In _tstScript.GetAllMethodParameters
+        For Each parm In _tstScript.GetAllMethodParameters
             row = dt.NewRow
-            row("Name") = tP.Name
-            row("Type") = tP.ParmType
+            row("Name") = parm.Name
+            row("Type") = parm.ParmType
             Try
 
                 ' When MethodParameters is Nothing or shorter than the parameter list, the
@@ -147,18 +147,17 @@ Friend Class TestScriptDisplay
         Dim row As DataRow
         Dim dt As DataTable
         dt = New DataTable("Inputs")
-        Dim ds As New DataSet
-        Dim tP As ParmInfo
-        Dim strListType As Type
-        strListType = Type.GetType("System.String")
-        dt.Columns.Add("Name", strListType)
-        dt.Columns.Add("Type", strListType)
+        Dim parm As ParmInfo
+        Dim stringType As Type
+        stringType = Type.GetType("System.String")
+        dt.Columns.Add("Name", stringType)
+        dt.Columns.Add("Type", stringType)
         dt.Columns.Add("Input", Type.GetType("System.Object"))
         Dim index As Integer
-        For Each tP In _tstScript.GetAllConstructorParameters()
+        For Each parm In _tstScript.GetAllConstructorParameters()
             row = dt.NewRow
-            row("Name") = tP.Name
-            row("Type") = tP.ParmType
+            row("Name") = parm.Name
+            row("Type") = parm.ParmType
             Try
                 row("Input") = If(_tstScript.ConstrParameters(index), DBNull.Value)
             Catch
@@ -254,8 +253,6 @@ Friend Class TestScriptDisplay
                     Next
                 End If
                 dTable.AcceptChanges()
-            Else
-
             End If
         Catch
         End Try
@@ -265,13 +262,13 @@ Friend Class TestScriptDisplay
     ''' first match is used.
     ''' </summary>
     Friend Sub SetCInput()
-        Dim tP As ParmInfo
-        For Each tP In _tstScript.GetAllConstructorParameters
-            If tP.Position = _dgConstructor.CurrentRow.Index Then
+        Dim parm As ParmInfo
+        For Each parm In _tstScript.GetAllConstructorParameters
+            If parm.Position = _dgConstructor.CurrentRow.Index Then
                 Dim inputValue As Object
                 Dim dTable As DataTable = _dgConstructor.DataSource
                 inputValue = dTable.Rows(_dgConstructor.CurrentRow.Index)(2)
-                Dim tInput As New TestInputDisplay(tP, inputValue)
+                Dim tInput As New TestInputDisplay(parm, inputValue)
                 If tInput.ShowDialog = Windows.Forms.DialogResult.OK Then
                     ProcessInputReturn(_dgConstructor, tInput.ReturnValue)
                 End If
@@ -281,15 +278,15 @@ Friend Class TestScriptDisplay
         Next
     End Sub
     Friend Sub SetMInput()
-        Dim tP As ParmInfo
-        For Each tP In _tstScript.GetAllMethodParameters
-            If tP.Position = _dgMethod.CurrentRow.Index Then
+        Dim parm As ParmInfo
+        For Each parm In _tstScript.GetAllMethodParameters
+            If parm.Position = _dgMethod.CurrentRow.Index Then
                 Dim inputValue As Object
                 Dim dTable As DataTable = _dgMethod.DataSource
                 inputValue = dTable.Rows(_dgMethod.CurrentRow.Index)(2)
                 ' Kept in the WithEvents field rather than a local so the display's events can
                 ' be handled here.
-                _tstInputDisplay = New TestInputDisplay(tP, inputValue)
+                _tstInputDisplay = New TestInputDisplay(parm, inputValue)
                 If _tstInputDisplay.ShowDialog = Windows.Forms.DialogResult.OK Then
                     ProcessInputReturn(_dgMethod, _tstInputDisplay.ReturnValue)
                     _tstInputDisplay.Close()

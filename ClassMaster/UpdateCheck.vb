@@ -16,7 +16,6 @@ Public Class UpdateCheck
     ''' </summary>
     Private Sub BackgroundUpdateChecker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles _backgroundUpdateChecker.DoWork
 
-        Dim status As String = String.Empty
         Dim updater As New ElviNia.ClientActivation.UpdateUtility
 
         _errorInfo = String.Empty
@@ -42,12 +41,11 @@ Public Class UpdateCheck
     End Sub
 
     '******************************************************************
-    'Needed for backgroudworker
+    'Needed for backgroundworker
     Private Delegate Sub SetStatusLabelDelegate(ByVal status As String)
     '******************************************************************
     Private Sub BackgroundDownloader_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles _backgroundDownLoader.DoWork
 
-        Dim status As String = String.Empty
         Dim updater As New ElviNia.ClientActivation.UpdateUtility
         Dim version As String
 

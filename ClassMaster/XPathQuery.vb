@@ -50,8 +50,6 @@ Public Class XPathQuery
     End Sub
 
     Private Sub butGo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butGo.Click
-        Dim nodes As XmlNodeList = Nothing
-
         Try
             ' This is true for XmlNode or any base of it, such as Object, so an Object caller also
             ' gets a single node.
@@ -123,7 +121,6 @@ Public Class XPathQuery
                     If GetType(XmlDocument).IsAssignableFrom(viewer.EditedParm.GetType) Then
                         _doc = CType(viewer.EditedParm, XmlDocument)
                     Else
-                        _doc = Nothing
                         _doc = New XmlDocument
                         _doc.LoadXml(CStr(viewer.EditedParm))
                     End If
