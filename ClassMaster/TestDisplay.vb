@@ -1,6 +1,6 @@
 Imports System.IO
 Imports System.Text
-Imports IxbeRix.CDTesting
+Imports IxbeRix.Testing
 Imports IxbeRix.Utilities
 
 
