@@ -94,8 +94,8 @@ Partial Public Class tester
 
         If Not tvAsmView.Nodes.ContainsKey("Assemblies") Then
             With tvAsmView.Nodes.Add("Assemblies", "Assemblies")
-                .ImageKey = "assemblies"
-                .SelectedImageKey = "assemblies"
+                .ImageKey = ImageKeys.Assemblies
+                .SelectedImageKey = ImageKeys.Assemblies
             End With
         End If
 
@@ -112,8 +112,8 @@ Partial Public Class tester
                     ' The Tag records the DisplayInternals value the children were built with.
                     ' BeforeExpand rebuilds the children whenever the current value differs.
                     setNode.Tag = ClassMasterRuntime.DisplayInternals
-                    setNode.ImageKey = "assembly"
-                    setNode.SelectedImageKey = "assembly"
+                    setNode.ImageKey = ImageKeys.Assembly
+                    setNode.SelectedImageKey = ImageKeys.Assembly
                     ' This placeholder child gives the node an expand glyph.
                     ' tvAsmView_BeforeExpand replaces it with the real children on first expand,
                     ' so members load only when asked for.
@@ -124,11 +124,11 @@ Partial Public Class tester
                     ' members.
                     errorAssembly = CType(infoAssembly, ErrorAssy)
                     setNode = tvAsmView.Nodes.Insert(nsub, infoAssembly.Name, infoAssembly.Name)
-                    setNode.ImageKey = "error"
-                    setNode.SelectedImageKey = "error"
+                    setNode.ImageKey = ImageKeys.Error
+                    setNode.SelectedImageKey = ImageKeys.Error
                     Dim errorNode As TreeNode = setNode.Nodes.Add(errorAssembly.LoadError)
-                    errorNode.ImageKey = "error"
-                    errorNode.SelectedImageKey = "error"
+                    errorNode.ImageKey = ImageKeys.Error
+                    errorNode.SelectedImageKey = ImageKeys.Error
                 End If
             Else
                 ' A name that already has a root node gets no second node. Instead nsub jumps to
@@ -205,8 +205,8 @@ Partial Public Class tester
             ' Interfaces go under a group node. They are added as ordinary type nodes, each with
             ' its own placeholder for lazy loading.
             inode = typeNode.Nodes.Add("Implemented Interfaces")
-            inode.ImageKey = "implementedinterfaces"
-            inode.SelectedImageKey = "implementedinterfaces"
+            inode.ImageKey = ImageKeys.ImplementedInterfaces
+            inode.SelectedImageKey = ImageKeys.ImplementedInterfaces
             For Each ty As TestType In tstType.Interfaces.Values
                 LoadType(ty, inode)
             Next
