@@ -25,7 +25,7 @@ namespace ClassMaster.Runtime
 		public static readonly string Property = "property";
 		/// <summary>Internal Property.</summary>
 		public static readonly string PropertyInternal = "propertyinternal";
-		/// <summary>Protected Pororty.</summary>
+		/// <summary>Protected Property.</summary>
 		public static readonly string PropertyProtected = "propertyprotected";
 		/// <summary>Private Property.</summary>
 		public static readonly string PropertyPrivate = "propertyprivate";
@@ -83,7 +83,7 @@ namespace ClassMaster.Runtime
 		public static readonly string Assemblies = "assemblies";
 		/// <summary>Error.</summary>
 		public static readonly string Error = "error";
-		/// <summary>Imeplemented Interfaces.</summary>
+		/// <summary>Implemented Interfaces.</summary>
 		public static readonly string ImplementedInterfaces = "implementedinterfaces";
 	}
 }
